@@ -10,31 +10,31 @@ Public Class AppConfig
 
 #Region "Defaults"
     Friend Const ApplicationName As String = "DrabeVia.Melrefen.CoreUI"
-    Const DefaultPathToTVNC As String = "C:\Mellelio\TightVNC\tvnviewer.exe"
+    Const DefaultPathToTVNC As String = "/usr/bin/xtightvncviewer"
     Const DefaultStationViewOrder As String = ""
     Const DefaultAntennaViewOrder As String = ""
     ''' <summary>
     ''' Rectangle is a structure and cannot be a Const, so this default is a ReadOnly field.
     ''' </summary>
     ReadOnly DefaultBounds As Drawing.Rectangle = New Drawing.Rectangle(0, 0, 0, 0)
-    Const DefaultWindowState As Windows.Forms.FormWindowState = Windows.Forms.FormWindowState.Normal
+    Const DefaultWindowState As System.Windows.Forms.FormWindowState = System.Windows.Forms.FormWindowState.Normal
     Const DefaultKeepWindowOnTop As Boolean = False
     Const DefaultMinimizeToSysTray As Boolean = False
     Const DefaultVerboseLogging As Boolean = True
 
     Const DefaultCoreEndpointName As String = "netPipe_CoreUI"
     Const DefaultServiceNameHost As String = "DrabeVia-Melrefen"
-    Const DefaultSQL_MELLELIO_DataSource = "sqlhost.example\SQLEXPRESS2022"
-    Const DefaultSQL_MELLELIO_InitialCatalog = "DrabeVia_2020"
-    Const DefaultSQL_MELLELIO_IntegratedSecurity = True
-    Const DefaultSQL_MELLELIO_User = "MelrefenUser1"
-    Const DefaultSQL_MELLELIO_Password = "YOUR_PASSWORD"
+    Const DefaultSQL_MELLELIO_DataSource = "127.0.0.1"
+    Const DefaultSQL_MELLELIO_InitialCatalog = "Melrefen"
+    Const DefaultSQL_MELLELIO_IntegratedSecurity = False
+    Const DefaultSQL_MELLELIO_User = "melrefen"
+    Const DefaultSQL_MELLELIO_Password = "melrefen"
 
-    Const DefaultCustomerDataSource = "sqlhost.example\SQLEXPRESS2022"
-    Const DefaultCustomerInitialCatalog = "DrabeVia_2020"
-    Const DefaultCustomerIntegratedSecurity = True
-    Const DefaultCustomerUser = "XCustomerUser1"
-    Const DefaultCustomerPassword = "YOUR_PASSWORD"
+    Const DefaultCustomerDataSource = "127.0.0.1"
+    Const DefaultCustomerInitialCatalog = "Melrefen"
+    Const DefaultCustomerIntegratedSecurity = False
+    Const DefaultCustomerUser = "melrefen"
+    Const DefaultCustomerPassword = "melrefen"
 
 #End Region
 
@@ -47,7 +47,7 @@ Public Class AppConfig
     Public Property StationViewOrder As String
     Public Property AntennaViewOrder As String
     Public Property Bounds As Drawing.Rectangle
-    Public Property WindowState As Windows.Forms.FormWindowState
+    Public Property WindowState As System.Windows.Forms.FormWindowState
     Public Property KeepWindowOnTop As Boolean
     Public Property MinimizeToSysTray As Boolean
     Public Property VerboseLogging As Boolean

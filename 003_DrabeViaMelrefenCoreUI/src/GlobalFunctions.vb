@@ -20,6 +20,11 @@ Friend Module GlobalFunctions
         Return sAppDataDir
     End Function
 
+    ''' <returns>The folder that holds config.json: the application data directory.</returns>
+    Friend Function GetConfigPath() As String
+        Return GetApplicationDataDirectory()
+    End Function
+
     Friend Function GetCoreConnectionString() As String
         ' Fields are decrypted before they are read, so the builder receives the plain user and
         ' password values.

@@ -196,9 +196,9 @@ Public Class frmEditStation
     Private Sub SaveConfiguration()
         If mFormValidator.AllControlsAreValid Then
 
-            ' A new object replaces the one passed in, so callers must read StnConfig after OK
-            ' instead of relying on their own reference.
-            StnConfig = New StationMaster()
+            ' An edited station keeps its other fields (IP address, creation date, auth); a new
+            ' station starts from a new object, so callers must read StnConfig after OK.
+            StnConfig = If(StnConfig, New StationMaster())
             StnConfig.Name = Me.txtName.Text.Trim
             StnConfig.Description = Me.txtDescription.Text.Trim
             StnConfig.StationType = Me.txtStationType.Text.Trim

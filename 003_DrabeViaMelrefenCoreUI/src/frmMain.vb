@@ -347,22 +347,22 @@ Public Class frmMain
             Else
                 ' Invokation not required. Call function directly.
                 Select Case eventType
-                    ' Created adds a row without looking for an existing one. Updated changes only
-                    ' rows already in the grid. Logon adds the row or refreshes it. Logout removes
-                    ' the row. Deleted rewrites the row from stnInfo.StnMaster and leaves it in
-                    ' the grid, so only Logout takes a row away.
-                    Case StationEventType.Created
+                    ' Added adds a row without looking for an existing one. StatusChanged changes only
+                    ' rows already in the grid. ConnectionStatusChanged adds the row or refreshes it. Removed removes
+                    ' the row. Modified rewrites the row from stnInfo.StnMaster and leaves it in
+                    ' the grid, so only Removed takes a row away.
+                    Case StationEventType.Added
                         StnMstr_Created(stnInfo)
-                    Case StationEventType.Updated
+                    Case StationEventType.StatusChanged
                         ' Only covers the area starting at and below column
                         ' 2 (i.e. Station type, IP address, Status, Up time,
                         ' etc. Does not include Name or Description.)
                         StnMonitor_Logon(stnInfo)
-                    Case StationEventType.Logon
+                    Case StationEventType.ConnectionStatusChanged
                         StnMstr_update(stnInfo)
-                    Case StationEventType.Logout
+                    Case StationEventType.Removed
                         StnMonitor_Logout(stnInfo)
-                    Case StationEventType.Deleted
+                    Case StationEventType.Modified
                         StnMstr_Changed(stnInfo)
                 End Select
             End If
@@ -392,10 +392,10 @@ Public Class frmMain
             Else
                 ' Invokation not required. Call function directly.
                 Dim svcName As String = svcStatus.ServiceName
-                ' Only the status named SQL_MELLELIO_InitialCatalog changes a label. Every other
+                ' Only the status named as the SQL_MELLELIO_InitialCatalog value changes a label. Every other
                 ' service name is ignored, so tsslCustomerDBStatus is never set Active from here.
                 Select Case svcName
-                    Case "SQL_MELLELIO_InitialCatalog"
+                    Case App.Configuration.SQL_MELLELIO_InitialCatalog
                         UpdateDatabaseStatus(tsslGalaxyTrackDBStatus, App.Configuration.SQL_MELLELIO_InitialCatalog, svcStatus.IsOpen)
 
                     Case Else
