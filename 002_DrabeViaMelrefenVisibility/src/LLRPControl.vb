@@ -619,7 +619,7 @@ Partial Public Class LLRPControl
 	''' Returns the live table, not a copy. Changes made by the caller affect the next ROSpec built.
 	''' </summary>
 	Public Function GetAntennaList() As Hashtable
-		If mAntennaConfig IsNot Nothing OrElse mAntennaConfig.Count > 0 Then
+		If mAntennaConfig IsNot Nothing AndAlso mAntennaConfig.Count > 0 Then
 			Return mAntennaConfig
 		Else
 			Return Nothing
@@ -1095,7 +1095,7 @@ Partial Public Class LLRPControl
 							Case IdentificationType.MAC_EUI48
 								mId = ident.ReaderID.ToArray.AsString()
 							Case IdentificationType.EPC
-								mId = String.Format("EPC {0}", ident.ReaderID.Count * 8, ident.ReaderID.ToArray.AsString(""))
+								mId = String.Format("EPC {0} {1}", ident.ReaderID.Count * 8, ident.ReaderID.ToArray.AsString(""))
 							Case Else
 								mId = ident.ReaderID.ToArray.AsString()
 						End Select
