@@ -72,11 +72,9 @@ Public Class CabineTrk128Factory
     ''' <param name="Uri">Tag Encoding URI to test.</param>
     ''' <returns>True if the URI matches one of the valid CAB-DV URI types; otherwise, false.</returns>
     Public Overrides Function IsValidTagEncoding(Uri As String) As Boolean
-        ' The pattern accepts sourcesink or sink, then 1 or 2, then 19 digits, a dot and one
-        ' digit, for example urn:cabinettrack:tag:nonepc:sink:2:0000000000000000001.3. IsMatch
-        ' is unanchored, so text before or after a matching part still passes. A null Uri
-        ' makes Regex.IsMatch throw.
-        Return Text.RegularExpressions.Regex.IsMatch(Uri, "urn:cabinettrack:tag:nonepc:(sourcesink|sink):[12]:\d{19}\.\d")
+        ' The full tag URI form that CabinetTrk128 writes and parses. A null Uri makes
+        ' Regex.IsMatch throw.
+        Return Text.RegularExpressions.Regex.IsMatch(Uri, CabinetTrk128.UriRegexPatternTag)
     End Function
 
     ''' <summary>

@@ -30,15 +30,16 @@ Partial Public Class CabinetTrk128
 
 	' Regex strings for the individual URI fields
 	Private Const UriRegexPatternFilterValue As String = "[0-3]"
-	Private Const UriRegexPatternTagTypeValue As String = "(12[0-7]|1[0-1][0-9]|0[0-9][1-9]|0[1-9]|[1-9])"
+	Private Const UriRegexPatternTagTypeValue As String = "(12[0-7]|1[0-1][0-9]|0?[1-9][0-9]|0{0,2}[1-9])"
 	Private Const UriRegexPatternYear As String = "(102[0-3]|10[0-1][0-9]|[0-9]{3})"
-	Private Const UriRegexPatternDOY As String = "(3[0-6]{2}|[1-2][1-9]{2}|[0-9][1-9])"
+	Private Const UriRegexPatternDOY As String = "(36[0-6]|3[0-5][0-9]|[12][0-9]{2}|0?[1-9][0-9]|0{0,2}[1-9])"
 	Private Const UriRegexPatternSNPrefix As String = "([A-Z]{1,3})"
 	Private Const UriRegexPatternSNSuffix As String = "([0-9]{20})"
 
 	''' <summary> The regex string for validating the body of the URI. </summary>
 	Public Const UriRegexPatternTagBody As String _
 		= UriRegexPatternFilterValue & "\." &
+			UriRegexPatternTagTypeValue & "\." &
 			UriRegexPatternYear & "\." &
 			UriRegexPatternDOY & "\." &
 			UriRegexPatternSNPrefix & "\." &
@@ -107,6 +108,9 @@ Partial Public Class CabinetTrk128
 		_Reserved_6 = 6
 		''' <summary>Private; Implementer defined</summary>
 		_Reserved_7 = 7
+		None = 0
+		ID_Only = 1
+		ID_Plus = 2
 	End Enum
 
 	''' <summary>
@@ -134,6 +138,17 @@ Partial Public Class CabinetTrk128
 		''' the 7-bit field.
 		''' </summary>
 		Unknown = 255
+		InvalidTagType = 0
+		Box = 6
+		EnginePort = 7
+		EngineStbd = 8
+		TagTester = 9
+		None = 10
+		Manufactured = 11
+		Inventory = 12
+		Listing = 13
+		Scanned = 14
+		ListingSold = 15
 
 	End Enum
 
@@ -480,7 +495,7 @@ Partial Public Class CabinetTrk128
 		' The PC word is placed ahead of the EPC words so the factory reads the whole reply as one
 		' hex string.
 		Try
-			Dim EPCHex As String = Gen2PC.ToString("X") & ArrayEx.AsString(EPCData, "X", "")
+			Dim EPCHex As String = Gen2PC.ToString("X4") & ArrayEx.AsString(EPCData, "X4", "")
 			Dim EPC As TDS.EPCEncoding = Nothing
 			TDS.EPCEncodingFactory.TryParseHex(EPCHex, EPC)
 			Return EPC
@@ -516,16 +531,15 @@ Partial Public Class CabinetTrk128
 		Dim uriMatch As Match = Regex.Match(Uri, UriRegexPatternTag)
 		If uriMatch.Success Then
 			' parse out the label ID and remainder
-			Dim fields() As String = Uri.Split(":"c)(5).Split("."c)
+			Dim fields() As String = Uri.Split(":"c)(4).Split("."c)
 			Dim FilterValueElem As FilterValues = CByte(fields(0))
 			Dim TagTypeElem As UInt16 = CUInt(fields(1))
-			Dim YearElem As UInt16 = CUInt(fields(2))
+			Dim YearElem As UInt16 = CUInt(fields(2)) + 2024
 			Dim DoYElem As UInt16 = CUInt(fields(3))
-			Dim CharSetElem As UInt16 = CUInt(fields(4))
-			Dim SNSuffixElem As UInt16 = CUInt(fields(5))
-			Dim SerialNbrElem As UInt16 = CUInt(fields(6))
+			Dim CharSetElem As String = fields(4)
+			Dim SNSuffixElem As UInt64 = CULng(fields(5))
 			Try
-				ret = New CabinetTrk128(FilterValueElem, CType(TagTypeElem, Tag_Type), CharSetElem, SNSuffixElem, CStr(SerialNbrElem))
+				ret = New CabinetTrk128(FilterValueElem, CType(TagTypeElem, Tag_Type), YearElem, DoYElem, CharSetElem & SNSuffixElem)
 			Catch ex As Exception
 				Throw ex
 			End Try
