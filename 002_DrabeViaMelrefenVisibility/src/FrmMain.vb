@@ -47,7 +47,7 @@ Public Class FrmMain
     Private mFontSizeIsSet As Boolean
     Protected Shared mTagMgr As TagManager
     ''' <summary>
-    ''' Shared, and True only between StartRFID and the next opening of Options.
+    ''' Shared, and False only while Options is open.
     ''' </summary>
     Protected Shared mReaderCanError As Boolean = False
     Private gridTagObsIdx As Integer
@@ -151,8 +151,8 @@ Public Class FrmMain
     End Sub
     Private Sub mnuOptions_Click(sender As Object, e As EventArgs) Handles mnuOptions.Click
         Try
-            ' From here on, tags are ignored and the startup tick does nothing, until StartRFID
-            ' runs again and sets this flag back.
+            ' From here on, tags are ignored and the startup tick does nothing, until Options
+            ' closes or StartRFID runs again and sets this flag back.
             mReaderCanError = False
 
             ' InstalledResourceCode holds the hashed form. CheckPasswordEntry compares it with
@@ -217,6 +217,7 @@ Public Class FrmMain
                 ShutdownRFID()
 
             Else
+                mReaderCanError = True
                 If Not RfidController Is Nothing AndAlso
                     Not mCoreCtrl Is Nothing AndAlso
                     RfidController.IsRunning AndAlso
@@ -767,14 +768,14 @@ Public Class FrmMain
 
                     'Send the tag information and obtain the status
                     Dim tagIsDuplicated As String = ""
-                    ' AddTag is keyed by the full EPC hex string. Only a Register status goes on
+                    ' AddTag is keyed by the full EPC hex string. Only a New status goes on
                     ' to the grid and the core; any other status leaves both untouched.
                     Dim status As TagManager.TagStatus = mTagMgr.AddTag(tag.EPCTag.GetHexStringFull())
                     lineFailure = 1
-                    If status = TagManager.TagStatus.Register Then
+                    If status = TagManager.TagStatus.New Then
                         'Convert Tag to EPCBase
                         epcBase = CabinetTrk128.TryConvertTagHexToCabinetTrk96(tag.EPCTag.GetHexStringFull)
-                        If epcBase Is Nothing Then Exit Sub
+                        If epcBase Is Nothing Then Continue For
 
                         lineFailure = 2
 
@@ -831,7 +832,7 @@ Public Class FrmMain
                             ' CInt on the RSSI text rounds a fractional value and throws on text
                             ' that is not numeric. That exception is caught below with lineFailure
                             ' = 4.
-                            Dim newObservation As New Observation(DateAndTime.Now(), tag.EPCTag.GetHexStringFull, tag.SerializedTIDString, tag.Antenna, CInt(tag.RSSI.ToString), App.Configuration.StationName, tagIsDuplicated, Observation.ObservationType.InventoryTag, CStr(tag.Antenna), CShort(epcBase.FilterValue), epcBase.TagType)
+                            Dim newObservation As New Observation With {.ObservationTime = DateAndTime.Now(), .EPCData = tag.EPCTag.GetHexStringFull, .SerializedTID = tag.SerializedTIDString, .Antenna = tag.Antenna, .RSSI = CInt(tag.RSSI.ToString), .StationName = App.Configuration.StationName, .Portal = tagIsDuplicated, .ObsType = Observation.ObservationType.Visibility, .UserId = CStr(tag.Antenna), .TagFilterValue = CShort(epcBase.FilterValue), .TagType = epcBase.TagType}
                             newObservation.TagType = epcBase.TagType
                             ' Without a core client the sighting is still shown on screen but is
                             ' not reported.
@@ -889,7 +890,7 @@ Public Class FrmMain
                 ShutdownCore()
             End If
 
-            mCoreCtrl = New CoreClientControl(App.Configuration.CoreEndPointName, key)
+            mCoreCtrl = New CoreClientControl(App.Configuration.CoreEndPointName, Nothing, key)
 
             AddHandler mCoreCtrl.ConnectionStatusChanged, AddressOf mCoreCtrl_ConnectionStatusChanged
             AddHandler mCoreCtrl.AuthenticationChanged, AddressOf mCoreCtrl_AuthenticationChanged
@@ -954,7 +955,7 @@ Public Class FrmMain
             ' Is response object NULL?
             If e Is Nothing Then
                 ' Yes create invalid object
-                e = New CoreAuthResponse(ErrorCode.UnknownError, "Null object")
+                e = New CoreAuthResponse(ErrorCode.Unknown, "Null object")
                 newAuth = False
             Else
                 ' Not IsError

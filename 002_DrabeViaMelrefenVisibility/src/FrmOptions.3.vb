@@ -47,13 +47,13 @@ Partial Public Class FrmOptions
 
 
    ''' <summary>
-   ''' Relies on naming. The page name is "TP" plus the button name without its first three
-   ''' characters, so "btnCore" looks for "TPCore". A name shorter than three characters makes
+   ''' Relies on naming. The page name is "tab" plus the button name without its first three
+   ''' characters, so "btnCore" looks for "tabCore". A name shorter than three characters makes
    ''' Substring throw.
    ''' </summary>
    Private Sub SelectPanelFromButton(menuButton As Button)
       If menuButton IsNot Nothing Then
-         Dim page As TabPage = TryCast(Me.FindControlByName(Me.tbcPanels, "TP" & menuButton.Name.Substring(3)), TabPage)
+         Dim page As TabPage = TryCast(Me.FindControlByName(Me.tbcPanels, "tab" & menuButton.Name.Substring(3)), TabPage)
          Me.ShowPanel(page, menuButton)
       End If
    End Sub

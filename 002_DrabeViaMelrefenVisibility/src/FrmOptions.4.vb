@@ -107,11 +107,11 @@ Partial Public Class FrmOptions
     End Function
 
     ''' <summary>
-    ''' Replaces the first three characters with "tle", so "tabGeneral" gives "tleGeneral". A name
+    ''' Replaces the first three characters with "btn", so "tabGeneral" gives "btnGeneral". A name
     ''' shorter than three characters throws.
     ''' </summary>
     Private Function GetTabKey(TapPage As TabPage) As String
-        Return "tle" & TapPage.Name.Substring(3)
+        Return "btn" & TapPage.Name.Substring(3)
     End Function
 
     Private Sub ResetMenuButtons(tabButton As Button)

@@ -90,7 +90,7 @@ Public Class FrmReport
                     Dim CaDOY As UShort = CUShort(Me.txtDOY.Text)
 
                     Dim Cabinet As New CabinetTrk128(CType(Filter, CabinetTrk128.FilterValues), CType(CabType, CabinetTrk128.Tag_Type), CUShort(CertYear), CaDOY, SN)
-                    Dim EPC As String = "urn:epc:tag:cttrk-128:" & Cabinet.GetHexString
+                    Dim EPC As String = Cabinet.GetTagUriString
                     Dim Response As ObservationLogListResponse = Nothing
                     Dim ObservationList As New List(Of Observation)
                     Dim RowList As New List(Of dsTagData.TagDataRow)
@@ -128,7 +128,7 @@ Public Class FrmReport
                         Else
                             row.RSSI = obs.RSSI
                         End If
-                        row.Timestamp = CDate(obs.ObservationTime.ToString("yyyyMMdd HH:mm:ss"))
+                        row.Timestamp = obs.ObservationTime
                         row.EndEdit()
                         RowList.Add(row)
                         inc += 1

@@ -146,6 +146,12 @@ Namespace My.Resources
             End Get
         End Property
         
+        Friend ReadOnly Property ObvitecLogo() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("ObvitecLogo", resourceCulture),System.Drawing.Bitmap)
+            End Get
+        End Property
+        
         Friend ReadOnly Property RenleTro() As System.Drawing.Icon
             Get
                 Dim obj As Object = ResourceManager.GetObject("RenleTro", resourceCulture)
