@@ -60,7 +60,8 @@ Public Class CoreClientControl
     Private _lastErrMsg As String
     Private _recoBaseline As DateTime
     Private _lastConnEvent As DateTime
-    Private _stationStatus As StationStatus
+    Private _stationStatus As New StationStatus
+    Private ReadOnly _authLock As New Object
 
     ''' <summary>
     ''' These are manual-reset events, so each stays signalled until the worker thread calls
@@ -648,7 +649,7 @@ Public Class CoreClientControl
     ''' True only when the last logon response exists and has no error.
     ''' </summary>
     Private Function IsAuthenticated() As Boolean
-        SyncLock Me._authResponse
+        SyncLock Me._authLock
             Return Me._authResponse IsNot Nothing AndAlso Not Me._authResponse.IsError
         End SyncLock
     End Function
@@ -710,8 +711,8 @@ Public Class CoreClientControl
         Dim ret As Boolean = False
 
         Try
-            Dim lastErr As ErrorCode = Me._authResponse.ErrCode
-            SyncLock (Me._authResponse)
+            Dim lastErr As ErrorCode = If(Me._authResponse Is Nothing, ErrorCode.Unknown, Me._authResponse.ErrCode)
+            SyncLock Me._authLock
                 AppLogger.LogMsg(LogLevel.Debug, _
                                 "Core Client => Calling VenturerClientLogon, {0}, {1}", _
                                 Me._curClient.Endpoint.Address.ToString, Me._serialNoEncoded)

@@ -20,5 +20,6 @@
     ServerFault
     NoResponse
     BaseNotAuthorized
+    SpacesOne_Tx_Error
     Unknown = 255
 End Enum

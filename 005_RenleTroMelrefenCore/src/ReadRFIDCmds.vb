@@ -157,7 +157,7 @@ Partial Public Class RFIDTagReadInfo
         Me.Portal = Portal
     End Sub
     Public Sub New(ByVal Timestamp As Date, ByVal EPCData As EPCEncoding, ByVal Antenna As Integer, ByVal ObsType As ObservationType)
-        Me.New(Timestamp, EPCData, Nothing, Antenna, ObsType)
+        Me.New(Timestamp, EPCData.GetHexStringFull, Nothing, Nothing, Antenna, ObsType, 0, Nothing, 0, Nothing, Nothing, 0)
     End Sub
 
     Public ReadOnly Property ObsTypeAsCode() As String
