@@ -3,6 +3,13 @@ Imports System.Data.SqlClient
 
 
 Module GlobalFunctions
+    ' Last known open state of each database, kept by DrabeViaCoreService.Public_Nucleus2Service.
+    Friend isOpen_Nucleus2 As Boolean
+    Friend isOpen_Tracker100 As Boolean
+    ' Key and comma-separated property names of the settings file's encrypted fields.
+    Friend Const KeyAppConfig As String = AppConfig.AssemblyName
+    Friend Const FieldsToEncrypt As String = "SQL_MELLELIO_Password,SQLCustomerPassword"
+
     ''' <summary>
     ''' Built once and cached in the static local, so later changes to company or product name
     ''' are not picked up.

@@ -185,7 +185,7 @@ Public Class StationManager
           For Each StnMaster As StationMaster In StationMasterList
 
             ' Create a new StationInfo Class per Station
-            Dim newStnInfo As New StationInfo(StnMaster)
+            Dim newStnInfo As New StationInfo(StnMaster, New StationStatus)
 
             ' Use List(Of stationINFO) to add it to List Of Station
             mStnInfoList.Add(newStnInfo)
@@ -250,11 +250,11 @@ Public Class StationManager
                 StnInfo.StnMaster.LicenseKey = STnMaster.LicenseKey
 
                 'Notifies subscriber of STn Master Info is changes SvcMgr via SvcMgCoordinator for Client Service Event Management
-                RaiseEvent StationChanged(StationEventType.MasterInfoChanged, StnInfo)
+                RaiseEvent StationChanged(StationEventType.Modified, StnInfo)
               End If
 
               'Notifies subscriber of STn Master Info is changes SvcMgr via SvcMgCoordinator for Client Service Event Management
-              RaiseEvent StationChanged(StationEventType.MasterInfoChanged, StnInfo)
+              RaiseEvent StationChanged(StationEventType.Modified, StnInfo)
 
               found = True
               Exit For
@@ -272,7 +272,7 @@ Public Class StationManager
         For Each staleStn As StationInfo In staleStations
           mStnInfoList.Remove(staleStn)
           'Notifies subscriber of STn Master Info is changes SvcMgr via SvcMgCoordinator for Client Service Event Management
-          RaiseEvent StationChanged(StationEventType.RemoveInfo, staleStn)
+          RaiseEvent StationChanged(StationEventType.Removed, staleStn)
 
         Next
 
@@ -292,7 +292,7 @@ Public Class StationManager
 
           If Not found Then
             'create a new station    
-            Dim newStnInfo As New StationInfo(StnMaster)
+            Dim newStnInfo As New StationInfo(StnMaster, New StationStatus)
             mStnInfoList.Add(newStnInfo)
             'Notifies subscriber of STn Master Info is changes SvcMgr via SvcMgCoordinator for Client Service Event Management
             RaiseEvent StationChanged(StationEventType.Added, newStnInfo)
@@ -335,7 +335,7 @@ Public Class StationManager
       While mStnInfoList.Count > 0
 
         '       For this Station, OnStationChannged event is fired for the Sch Mgr processing 
-        RaiseEvent StationChanged(StationEventType.RemoveInfo, mStnInfoList(0))
+        RaiseEvent StationChanged(StationEventType.Removed, mStnInfoList(0))
         mStnInfoList.RemoveAt(0)
 
       End While
@@ -404,12 +404,12 @@ Public Class StationManager
         ' One status event can raise both Running and Logged.
         If StnStatusEvent.IsEnabledChanged Or StnStatusEvent.IsRunningChanged Then
           'Notifies subscriber of STn Master Info is changes SvcMgr via SvcMgCoordinator for Client Service Event Management
-          RaiseEvent StationChanged(StationEventType.Running, stnInfo)
+          RaiseEvent StationChanged(StationEventType.StatusChanged, stnInfo)
 
         End If
         If StnStatusEvent.IsOnLineChanged Then
           'Notifies subscriber of STn Master Info is changes SvcMgr via SvcMgCoordinator for Client Service Event Management
-          RaiseEvent StationChanged(StationEventType.Logged, stnInfo)
+          RaiseEvent StationChanged(StationEventType.ConnectionStatusChanged, stnInfo)
 
         End If
       End If
@@ -552,7 +552,7 @@ Public Class StationManager
         stnInfo.StationLoggedOff()
       End If
 
-      RaiseEvent StationChanged(StationEventType.Logged, stnInfo)
+      RaiseEvent StationChanged(StationEventType.ConnectionStatusChanged, stnInfo)
     Else
       mUpdateStationList.Set()
     End If
@@ -575,7 +575,7 @@ Public Class StationManager
       ' An unknown name triggers a full reload instead of adding the station here.
       stnInfo.StnMaster = updatedStationMaster
       stnInfo.LogTransaction("Station Master Updated for " & updatedStationMaster.Name)
-      RaiseEvent StationChanged(StationEventType.MasterInfoChanged, stnInfo)
+      RaiseEvent StationChanged(StationEventType.Modified, stnInfo)
     Else
       mUpdateStationList.Set()
     End If

@@ -48,11 +48,14 @@ Public Class SvcMain
       ' Create the Extended TCP Service Host
       mCoreUIHost = New ServiceHost(GetType(DrabeViaCoreUIService))
 
+      ' Mono's WCF throws on the discovery endpoint, so discovery is added on .NET only.
+      If Type.GetType("Mono.Runtime") Is Nothing Then
       ' Add a Discovery Behavior to the Uri based ServiceHost to enable Dynamic Lookup
       mCoreHost.Description.Behaviors.Add(New ServiceDiscoveryBehavior())
       ' Discovery behaviour and endpoint must be added before Open, because WCF does not allow
       ' the description to change once the host is open.
       mCoreHost.AddServiceEndpoint(New UdpDiscoveryEndpoint())
+      End If
       mCoreHost.Open()
 
       AppLogger.LogMsgUncond(LogLevel.eOpInfo, "DrabeViaCoreService (main) is UP. Host loading is complete")
@@ -88,6 +91,7 @@ Public Class SvcMain
     ' Hosts are closed first, so client calls stop before SystemManager is shut down.
     mCoreHost.Close()
     mCoreUIHost.Close()
+    mTagInitialization?.Dispose()
 
     ' 5 * 1000 passes the value 5000.
     ThreadManager.ShutdownThreads(5 * 1000, mSysMgr)

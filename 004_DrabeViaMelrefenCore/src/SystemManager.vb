@@ -321,7 +321,7 @@ Public Class SystemManager
           ' stored status directly.
           svcstat.IsOpen = DrabeViaCoreService.Public_Nucleus2Service(GlobalFunctions.isOpen_Nucleus2)
           If svcstat.IsOpen Then
-            svcstat.state = ServiceStatus.ServiceState.Running
+            svcstat.state = ServiceStatus.ServiceState.Open
           End If
           lstDBStatus.SetState(svcstat.IsOpen, svcstat.ErrMsg)
 
