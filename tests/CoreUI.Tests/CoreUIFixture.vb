@@ -1,0 +1,138 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.ServiceModel
+Imports System.Threading
+Imports DrabeVia.Melrefen
+Imports DrabeVia.Melrefen.CoreUI
+Imports RenleTro.Melrefen.Core
+Imports Westwind.Utilities.Configuration
+Imports Xunit
+
+''' <summary>Starts the SQL Server stand-in on a new database and the core's hosts as SvcMain starts them (ports of
+''' App.config), with station S1 logged on once from 127.0.0.1; the window watches a service named for this run.
+''' Puts the window's settings file back afterwards.</summary>
+Public Class CoreUIFixture
+    Implements IDisposable
+
+    Private ReadOnly mLock, mConfigFile, mConfig As String
+    Private ReadOnly mSql As Process
+    Private ReadOnly mSvc As New TestService
+    Public ReadOnly Admin As CoreUIClient
+
+    Private Class TestService : Inherits Core.SvcMain
+        Sub Go()
+            OnStart(Nothing)
+        End Sub
+        Sub Halt()
+            OnStop()
+        End Sub
+    End Class
+
+    Public Sub New()
+        mConfigFile = DirectCast(App.Configuration.Provider, ConfigurationFileConfigurationProvider(Of AppConfig)).ConfigurationFile
+        mConfig = If(File.Exists(mConfigFile), File.ReadAllText(mConfigFile), Nothing)
+        Dim l As New TcpListener(IPAddress.Loopback, 0)
+        l.Start()
+        Dim port = CType(l.LocalEndpoint, IPEndPoint).Port
+        l.Stop()
+        Dim dir = AppDomain.CurrentDomain.BaseDirectory & "/"
+        mSql = Process.Start(New ProcessStartInfo("mono", $"""{dir}SqlServerStandIn.exe"" --port {port} ""{Path.GetTempFileName()}"" ""{dir}Schema.sql""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        mSql.StandardOutput.ReadLine()
+        Threading.Tasks.Task.Run(AddressOf mSql.StandardOutput.ReadToEnd)
+        With Core.App.Configuration
+            .SQL_MELLELIO_DataSource = "127.0.0.1," & port
+            .SQL_MELLELIO_InitialCatalog = App.Configuration.SQL_MELLELIO_InitialCatalog
+            .SQL_MELLELIO_IntegratedSecurity = False
+            .SQL_MELLELIO_User = "melrefen"
+            .SQL_MELLELIO_Password = "melrefen"
+        End With
+        mSvc.Go()
+        App.Configuration.ServiceNameHost = "CoreUITests" & Process.GetCurrentProcess.Id
+        mLock = Path.Combine(Path.GetTempPath, App.Configuration.ServiceNameHost & ".lock")
+        ServiceRuns(True)
+        Admin = New CoreUIClient(New InstanceContext(New CoreUICallbackHandler), App.Configuration.CoreEndpointName)
+        Assert.True(Admin.InsertStation(New StationMaster With {.Name = "S1", .Description = "Gate_A", .ActivationKey = Key("S1"), .LicenseKey = "LIC1"}))
+        Dim stn As New CoreClient(New InstanceContext(New CoreCallbackHandler), New NetTcpBinding(SecurityMode.None), New EndpointAddress("net.tcp://localhost:8751/DrabeViaCoreService"))
+        stn.AuthenticateStation(Key("S1"))
+        WaitFor(Function() Admin.GetAllStations.Any(Function(s) s.Name = "S1" AndAlso s.IPAddress = "127.0.0.1"), 30)
+    End Sub
+
+    ''' <summary>Shows the service to the window as running or stopped the way mono-service does: by a lock file
+    ''' named for the service that holds the id of the live process hosting it.</summary>
+    Public Sub ServiceRuns(up As Boolean)
+        If up Then File.WriteAllText(mLock, Process.GetCurrentProcess.Id.ToString) Else File.Delete(mLock)
+    End Sub
+
+    Public Shared Function Key(name As String) As String
+        Return Convert.ToBase64String(Text.Encoding.UTF8.GetBytes(name & "hash|1"))
+    End Function
+
+    Public Shared Sub WaitFor(cond As Func(Of Boolean), seconds As Integer)
+        Dim sw = Stopwatch.StartNew
+        Do Until cond()
+            Assert.True(sw.Elapsed.TotalSeconds < seconds, "timed out")
+            Thread.Sleep(300)
+        Loop
+    End Sub
+
+    ''' <summary>Opens the main window on its own STA thread, as ControlApp runs it.</summary>
+    Public Shared Function Open() As frmMain
+        Dim f As frmMain = Nothing, shown As New ManualResetEvent(False)
+        Dim t As New Thread(Sub()
+                                f = New frmMain
+                                AddHandler f.Shown, Sub() shown.Set()
+                                Application.Run(f)
+                            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        Assert.True(shown.WaitOne(30000))
+        Return f
+    End Function
+
+    ''' <summary>File - Exit, then waits until the window is gone.</summary>
+    Public Shared Sub Close(m As frmMain)
+        Later(m, Sub() m.mnuFileExit.PerformClick())
+        WaitFor(Function() m.IsDisposed, 30)
+    End Sub
+
+    Public Shared Function Ui(Of T)(c As Control, fn As Func(Of T)) As T
+        Return DirectCast(c.Invoke(fn), T)
+    End Function
+
+    Public Shared Sub Ui(c As Control, a As Action)
+        c.Invoke(a)
+    End Sub
+
+    ''' <summary>For clicks that open a modal window: posted, not waited for.</summary>
+    Public Shared Sub Later(c As Control, a As Action)
+        c.BeginInvoke(a)
+    End Sub
+
+    ''' <summary>Waits for an open window of type T (and title, if given).</summary>
+    Public Shared Function Dialog(Of T As Form)(owner As Control, Optional title As String = Nothing) As T
+        Dim d As T = Nothing
+        WaitFor(Function()
+                    d = Ui(owner, Function() Application.OpenForms.OfType(Of T).LastOrDefault(Function(x) x.Visible AndAlso (title Is Nothing OrElse x.Text = title)))
+                    Return d IsNot Nothing
+                End Function, 30)
+        Return d
+    End Function
+
+    Public Shared Sub AnswerYes(owner As Control, title As String)
+        Dim box = Dialog(Of Form)(owner, title)
+        Ui(box, Sub() box.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick())
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mSvc.Halt()
+        mSql.Kill()
+        ServiceRuns(False)
+        If mConfig Is Nothing Then File.Delete(mConfigFile) Else File.WriteAllText(mConfigFile, mConfig)
+    End Sub
+End Class
+
+<CollectionDefinition("CoreUI")>
+Public Class CoreUICollection
+    Implements ICollectionFixture(Of CoreUIFixture)
+End Class

@@ -1,0 +1,164 @@
+Imports System.IO
+Imports System.Reflection
+Imports DrabeVia.Melrefen.CoreUI
+Imports Xunit
+Imports CoreUI.Tests.CoreUIFixture
+
+<Collection("CoreUI")>
+Public Class CoreUITests
+    Private ReadOnly F As CoreUIFixture
+
+    Public Sub New(f As CoreUIFixture)
+        Me.F = f
+    End Sub
+
+    Private Shared Function Row(m As frmMain, name As String) As DataGridViewRow
+        Return Ui(m, Function() m.dgvStationStatus.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(r) CStr(r.Cells(0).Value) = name))
+    End Function
+
+    Private Shared Sub Pick(lv As ListView, text As String)
+        Ui(lv, Sub()
+                   lv.SelectedItems.Clear()
+                   lv.Items.Cast(Of ListViewItem).First(Function(i) i.Text = text).Selected = True
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WindowListsStationsWithStatusAndShowsServiceStopped()
+        Dim m = Open()
+        WaitFor(Function() Row(m, "S1") IsNot Nothing, 30)
+        Assert.Equal("Core App Service is Active", Ui(m, Function() m.tsslCoreServiceStatus.Text))
+        Assert.Equal("Melrefen is Active", Ui(m, Function() m.tsslGalaxyTrackDBStatus.Text))
+        Dim online = F.Admin.GetAllStations.Single(Function(s) s.Name = "S1").IsOnLine
+        Assert.Equal(If(online, "Connected", "Disconnected"), Row(m, "S1").Cells(4).Value)
+        F.ServiceRuns(False)
+        WaitFor(Function() Ui(m, Function() m.tsslCoreServiceStatus.Text = "Core App Service is Inactive" AndAlso m.dgvStationStatus.Rows.Count = 0), 30)
+        F.ServiceRuns(True)
+        WaitFor(Function() Row(m, "S1") IsNot Nothing, 60)
+        Close(m)
+    End Sub
+
+    <Fact>
+    Public Sub EditStationsAddsEditsDeletesMovesAndRefusesBadEntries()
+        Dim m = Open()
+        WaitFor(Function() Ui(m, Function() m.mnuToolsEditStations.Enabled), 30)
+        Later(m, Sub() m.mnuToolsEditStations.PerformClick())
+        Dim d = Dialog(Of frmEditStations)(m)
+        For Each n In {"T1", "T2"}
+            Later(d, Sub() d.btnNew.PerformClick())
+            Dim e = Dialog(Of frmEditStation)(d)
+            For Each entry In {("", Key(n)), ("9" & n, Key(n)), (n, ""), (n, "YXxifGM="), (n, "%%"), (n, Key(n))}
+                Ui(e, Sub()
+                          e.txtName.Text = entry.Item1
+                          e.txtDescription.Text = "Dock"
+                          e.rtxActivationKey.Text = entry.Item2
+                          e.rtxLicenseKey.Text = "LIC2"
+                          e.btnOK.PerformClick()
+                      End Sub)
+                If entry.Item2 <> Key(n) OrElse entry.Item1 <> n Then Assert.True(Ui(e, Function() e.Visible), entry.ToString)
+            Next
+            WaitFor(Function() e.IsDisposed, 10)
+        Next
+        Assert.Equal({"S1", "T1", "T2"}, F.Admin.GetStationList.Select(Function(s) s.Name).OrderBy(Function(s) s))
+
+        Pick(d.lvwStations, "S1")
+        Later(d, Sub() d.btnEdit.PerformClick())
+        Dim ed = Dialog(Of frmEditStation)(d)
+        Ui(ed, Sub()
+                   ed.txtDescription.Text = "Gate_B"
+                   ed.btnOK.PerformClick()
+               End Sub)
+        WaitFor(Function() ed.IsDisposed, 10)
+        Assert.Equal("Gate_B", F.Admin.GetStationList.Single(Function(s) s.Name = "S1").Description)
+        Assert.Equal("127.0.0.1", Ui(d, Function() d.lvwStations.SelectedItems(0).SubItems(2).Text))
+
+        Pick(d.lvwStations, "T2")
+        Later(d, Sub() d.btnDelete.PerformClick())
+        AnswerYes(d, "Delete Relay Station Configuration")
+        WaitFor(Function() Ui(d, Function() d.lvwStations.Items.Count = 2), 10)
+        Assert.DoesNotContain(F.Admin.GetStationList, Function(s) s.Name = "T2")
+
+        Pick(d.lvwStations, "T1")
+        Ui(d, Sub() d.btnMoveUp.PerformClick())
+        Ui(d, Sub() d.btnClose.PerformClick())
+        Assert.Equal("T1,S1", App.Configuration.StationViewOrder)
+        Close(m)
+    End Sub
+
+    <Fact>
+    Public Sub EditAntennasAddsEditsAndDeletes()
+        Dim m = Open()
+        Later(m, Sub() m.mnuToolsEditAntennae.PerformClick())
+        Dim d = Dialog(Of frmEditAntennas)(m)
+        Ui(d, Sub() d.cboStations.SelectedItem = "S1")
+        Dim antenna = Function() F.Admin.GetAntennaMasterList("S1").SingleOrDefault
+        For Each power In {20D, 25D}
+            Later(d, Sub() If power = 20 Then d.btnNew.PerformClick() Else d.btnEdit.PerformClick())
+            Dim e = Dialog(Of frmAntennaEdit)(d)
+            Ui(e, Sub()
+                      If power = 20 Then e.nudAntennaID.Value = 3
+                      e.nudTxPower.Value = power
+                      e.btnOK.PerformClick()
+                  End Sub)
+            WaitFor(Function() e.IsDisposed, 10)
+            Assert.Equal(3, antenna().AntennaID)
+            Assert.Equal(power, antenna().TxPower)
+            Assert.Equal(power.ToString, Ui(d, Function() d.lvwAntennas.Items(0).SubItems(2).Text))
+        Next
+        Later(d, Sub() d.btnDelete.PerformClick())
+        AnswerYes(d, "Delete Antenna?")
+        WaitFor(Function() antenna() Is Nothing AndAlso Ui(d, Function() d.lvwAntennas.Items.Count = 0), 10)
+        Ui(d, Sub() d.btnClose.PerformClick())
+        Close(m)
+    End Sub
+
+    <Fact>
+    Public Sub TrayKeepOnTopAboutAndBoundsAreKept()
+        Dim m = Open()
+        Dim trayMgr = GetType(frmMain).GetField("m_SysTrayMgr", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m)
+        Dim tray = DirectCast(GetType(MinToSysTrayMgr).GetField("NotifyIcon", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(trayMgr), NotifyIcon).ContextMenuStrip.Items
+        Ui(m, Sub()
+                  m.chkMinimizeToSysTray.Checked = True
+                  tray(1).PerformClick()
+              End Sub)
+        Assert.False(Ui(m, Function() m.Visible OrElse m.ShowInTaskbar))
+        Ui(m, Sub() tray(0).PerformClick())
+        Assert.True(Ui(m, Function() m.Visible AndAlso m.WindowState = FormWindowState.Normal))
+        Ui(m, Sub() m.chkKeepWindowOnTop.Checked = True)
+        Assert.True(Ui(m, Function() m.TopMost))
+        Ui(m, Sub() m.mnuHelpAbout.PerformClick())
+        Dim about = Dialog(Of AboutBox)(m)
+        Ui(about, Sub() about.Close())
+        Dim b As New Rectangle(40, 50, 700, 380)
+        Ui(m, Sub() m.Bounds = b)
+        Close(m)
+        m = Open()
+        Assert.Equal(b, Ui(m, Function() m.Bounds))
+        Assert.True(Ui(m, Function() m.TopMost AndAlso m.chkMinimizeToSysTray.Checked))
+        Ui(m, Sub()
+                  m.chkKeepWindowOnTop.Checked = False
+                  m.chkMinimizeToSysTray.Checked = False
+              End Sub)
+        Close(m)
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickOnStationAddressStartsViewer()
+        Dim script = Path.Combine(Path.GetTempPath, "viewer" & Guid.NewGuid.ToString("N") & ".sh")
+        File.WriteAllText(script, "#!/bin/sh" & vbLf & "echo ""$@"" > ""$0.args""" & vbLf)
+        Process.Start("chmod", "+x " & script).WaitForExit()
+        App.Configuration.PathToTVNC = script
+        Dim m = Open()
+        WaitFor(Function() Row(m, "S1") IsNot Nothing, 30)
+        Ui(m, Sub()
+                  Dim r = Row(m, "S1")
+                  m.dgvStationStatus.CurrentCell = r.Cells(3)
+                  GetType(DataGridView).GetMethod("OnCellContentDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m.dgvStationStatus, {New DataGridViewCellEventArgs(3, r.Index)})
+              End Sub)
+        WaitFor(Function() File.Exists(script & ".args"), 10)
+        Assert.Equal("127.0.0.1:5000 -viewonly", File.ReadAllText(script & ".args").Trim)
+        Close(m)
+        File.Delete(script)
+        File.Delete(script & ".args")
+    End Sub
+End Class
