@@ -101,6 +101,9 @@ Public Class frmMain
         ' The base call raises Load first, so any Load handlers run before the grid is cleared and
         ' the saved state is restored.
         MyBase.OnLoad(e)
+        ' Mono raises Load again each time ShowInTaskbar recreates the handle (the tray manager
+        ' toggles it); the window is set up once.
+        If m_SysTrayMgr IsNot Nothing Then Return
 
         ' Clean out the grid...
         ' Toss in all the rows that represent
@@ -1195,6 +1198,8 @@ Public Class frmMain
             ' Empty bounds on a first run leave the designer size and CenterScreen in effect.
             ' Bounds are restored before WindowState so a maximized window keeps a normal size to
             ' return to.
+            ' Mono centres a CenterScreen form when it is shown, after Load; Manual keeps these bounds.
+            Me.StartPosition = FormStartPosition.Manual
             Me.Bounds = App.Configuration.Bounds
         End If
 

@@ -76,10 +76,14 @@ Public Class CoreUIFixture
         Loop
     End Sub
 
-    ''' <summary>Opens the main window on its own STA thread, as ControlApp runs it.</summary>
+    Private Shared Ui_ As Control
+
+    ''' <summary>Opens the main window on its own STA thread, as ControlApp runs it; Ui and Later run code on that thread.</summary>
     Public Shared Function Open() As frmMain
         Dim f As frmMain = Nothing, shown As New ManualResetEvent(False)
         Dim t As New Thread(Sub()
+                                Ui_ = New Control
+                                Dim h = Ui_.Handle
                                 f = New frmMain
                                 AddHandler f.Shown, Sub() shown.Set()
                                 Application.Run(f)
@@ -92,36 +96,36 @@ Public Class CoreUIFixture
 
     ''' <summary>File - Exit, then waits until the window is gone.</summary>
     Public Shared Sub Close(m As frmMain)
-        Later(m, Sub() m.mnuFileExit.PerformClick())
+        Later(Sub() m.mnuFileExit.PerformClick())
         WaitFor(Function() m.IsDisposed, 30)
     End Sub
 
-    Public Shared Function Ui(Of T)(c As Control, fn As Func(Of T)) As T
-        Return DirectCast(c.Invoke(fn), T)
+    Public Shared Function Ui(Of T)(fn As Func(Of T)) As T
+        Return DirectCast(Ui_.Invoke(fn), T)
     End Function
 
-    Public Shared Sub Ui(c As Control, a As Action)
-        c.Invoke(a)
+    Public Shared Sub Ui(a As Action)
+        Ui_.Invoke(a)
     End Sub
 
     ''' <summary>For clicks that open a modal window: posted, not waited for.</summary>
-    Public Shared Sub Later(c As Control, a As Action)
-        c.BeginInvoke(a)
+    Public Shared Sub Later(a As Action)
+        Ui_.BeginInvoke(a)
     End Sub
 
     ''' <summary>Waits for an open window of type T (and title, if given).</summary>
-    Public Shared Function Dialog(Of T As Form)(owner As Control, Optional title As String = Nothing) As T
+    Public Shared Function Dialog(Of T As Form)(Optional title As String = Nothing) As T
         Dim d As T = Nothing
         WaitFor(Function()
-                    d = Ui(owner, Function() Application.OpenForms.OfType(Of T).LastOrDefault(Function(x) x.Visible AndAlso (title Is Nothing OrElse x.Text = title)))
+                    d = Ui(Function() Application.OpenForms.OfType(Of T).LastOrDefault(Function(x) x.Visible AndAlso (title Is Nothing OrElse x.Text = title)))
                     Return d IsNot Nothing
                 End Function, 30)
         Return d
     End Function
 
-    Public Shared Sub AnswerYes(owner As Control, title As String)
-        Dim box = Dialog(Of Form)(owner, title)
-        Ui(box, Sub() box.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick())
+    Public Shared Sub AnswerYes(title As String)
+        Dim box = Dialog(Of Form)(title)
+        Ui(Sub() box.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick())
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -13,11 +13,11 @@ Public Class CoreUITests
     End Sub
 
     Private Shared Function Row(m As frmMain, name As String) As DataGridViewRow
-        Return Ui(m, Function() m.dgvStationStatus.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(r) CStr(r.Cells(0).Value) = name))
+        Return Ui(Function() m.dgvStationStatus.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(r) CStr(r.Cells(0).Value) = name))
     End Function
 
     Private Shared Sub Pick(lv As ListView, text As String)
-        Ui(lv, Sub()
+        Ui(Sub()
                    lv.SelectedItems.Clear()
                    lv.Items.Cast(Of ListViewItem).First(Function(i) i.Text = text).Selected = True
                End Sub)
@@ -27,12 +27,12 @@ Public Class CoreUITests
     Public Sub WindowListsStationsWithStatusAndShowsServiceStopped()
         Dim m = Open()
         WaitFor(Function() Row(m, "S1") IsNot Nothing, 30)
-        Assert.Equal("Core App Service is Active", Ui(m, Function() m.tsslCoreServiceStatus.Text))
-        Assert.Equal("Melrefen is Active", Ui(m, Function() m.tsslGalaxyTrackDBStatus.Text))
+        Assert.Equal("Core App Service is Active", Ui(Function() m.tsslCoreServiceStatus.Text))
+        Assert.Equal("Melrefen is Active", Ui(Function() m.tsslGalaxyTrackDBStatus.Text))
         Dim online = F.Admin.GetAllStations.Single(Function(s) s.Name = "S1").IsOnLine
         Assert.Equal(If(online, "Connected", "Disconnected"), Row(m, "S1").Cells(4).Value)
         F.ServiceRuns(False)
-        WaitFor(Function() Ui(m, Function() m.tsslCoreServiceStatus.Text = "Core App Service is Inactive" AndAlso m.dgvStationStatus.Rows.Count = 0), 30)
+        WaitFor(Function() Ui(Function() m.tsslCoreServiceStatus.Text = "Core App Service is Inactive" AndAlso m.dgvStationStatus.Rows.Count = 0), 30)
         F.ServiceRuns(True)
         WaitFor(Function() Row(m, "S1") IsNot Nothing, 60)
         Close(m)
@@ -41,46 +41,46 @@ Public Class CoreUITests
     <Fact>
     Public Sub EditStationsAddsEditsDeletesMovesAndRefusesBadEntries()
         Dim m = Open()
-        WaitFor(Function() Ui(m, Function() m.mnuToolsEditStations.Enabled), 30)
-        Later(m, Sub() m.mnuToolsEditStations.PerformClick())
-        Dim d = Dialog(Of frmEditStations)(m)
+        WaitFor(Function() Ui(Function() m.mnuToolsEditStations.Enabled), 30)
+        Later(Sub() m.mnuToolsEditStations.PerformClick())
+        Dim d = Dialog(Of frmEditStations)()
         For Each n In {"T1", "T2"}
-            Later(d, Sub() d.btnNew.PerformClick())
-            Dim e = Dialog(Of frmEditStation)(d)
+            Later(Sub() d.btnNew.PerformClick())
+            Dim e = Dialog(Of frmEditStation)()
             For Each entry In {("", Key(n)), ("9" & n, Key(n)), (n, ""), (n, "YXxifGM="), (n, "%%"), (n, Key(n))}
-                Ui(e, Sub()
+                Ui(Sub()
                           e.txtName.Text = entry.Item1
                           e.txtDescription.Text = "Dock"
                           e.rtxActivationKey.Text = entry.Item2
                           e.rtxLicenseKey.Text = "LIC2"
                           e.btnOK.PerformClick()
                       End Sub)
-                If entry.Item2 <> Key(n) OrElse entry.Item1 <> n Then Assert.True(Ui(e, Function() e.Visible), entry.ToString)
+                If entry.Item2 <> Key(n) OrElse entry.Item1 <> n Then Assert.True(Ui(Function() e.Visible), entry.ToString)
             Next
             WaitFor(Function() e.IsDisposed, 10)
         Next
         Assert.Equal({"S1", "T1", "T2"}, F.Admin.GetStationList.Select(Function(s) s.Name).OrderBy(Function(s) s))
 
         Pick(d.lvwStations, "S1")
-        Later(d, Sub() d.btnEdit.PerformClick())
-        Dim ed = Dialog(Of frmEditStation)(d)
-        Ui(ed, Sub()
+        Later(Sub() d.btnEdit.PerformClick())
+        Dim ed = Dialog(Of frmEditStation)()
+        Ui(Sub()
                    ed.txtDescription.Text = "Gate_B"
                    ed.btnOK.PerformClick()
                End Sub)
         WaitFor(Function() ed.IsDisposed, 10)
         Assert.Equal("Gate_B", F.Admin.GetStationList.Single(Function(s) s.Name = "S1").Description)
-        Assert.Equal("127.0.0.1", Ui(d, Function() d.lvwStations.SelectedItems(0).SubItems(2).Text))
+        Assert.Equal("127.0.0.1", Ui(Function() d.lvwStations.SelectedItems(0).SubItems(2).Text))
 
         Pick(d.lvwStations, "T2")
-        Later(d, Sub() d.btnDelete.PerformClick())
-        AnswerYes(d, "Delete Relay Station Configuration")
-        WaitFor(Function() Ui(d, Function() d.lvwStations.Items.Count = 2), 10)
+        Later(Sub() d.btnDelete.PerformClick())
+        AnswerYes("Delete Relay Station Configuration")
+        WaitFor(Function() Ui(Function() d.lvwStations.Items.Count = 2), 10)
         Assert.DoesNotContain(F.Admin.GetStationList, Function(s) s.Name = "T2")
 
         Pick(d.lvwStations, "T1")
-        Ui(d, Sub() d.btnMoveUp.PerformClick())
-        Ui(d, Sub() d.btnClose.PerformClick())
+        Ui(Sub() d.btnMoveUp.PerformClick())
+        Ui(Sub() d.btnClose.PerformClick())
         Assert.Equal("T1,S1", App.Configuration.StationViewOrder)
         Close(m)
     End Sub
@@ -88,14 +88,14 @@ Public Class CoreUITests
     <Fact>
     Public Sub EditAntennasAddsEditsAndDeletes()
         Dim m = Open()
-        Later(m, Sub() m.mnuToolsEditAntennae.PerformClick())
-        Dim d = Dialog(Of frmEditAntennas)(m)
-        Ui(d, Sub() d.cboStations.SelectedItem = "S1")
+        Later(Sub() m.mnuToolsEditAntennae.PerformClick())
+        Dim d = Dialog(Of frmEditAntennas)()
+        Ui(Sub() d.cboStations.SelectedItem = "S1")
         Dim antenna = Function() F.Admin.GetAntennaMasterList("S1").SingleOrDefault
         For Each power In {20D, 25D}
-            Later(d, Sub() If power = 20 Then d.btnNew.PerformClick() Else d.btnEdit.PerformClick())
-            Dim e = Dialog(Of frmAntennaEdit)(d)
-            Ui(e, Sub()
+            Later(Sub() If power = 20 Then d.btnNew.PerformClick() Else d.btnEdit.PerformClick())
+            Dim e = Dialog(Of frmAntennaEdit)()
+            Ui(Sub()
                       If power = 20 Then e.nudAntennaID.Value = 3
                       e.nudTxPower.Value = power
                       e.btnOK.PerformClick()
@@ -103,12 +103,12 @@ Public Class CoreUITests
             WaitFor(Function() e.IsDisposed, 10)
             Assert.Equal(3, antenna().AntennaID)
             Assert.Equal(power, antenna().TxPower)
-            Assert.Equal(power.ToString, Ui(d, Function() d.lvwAntennas.Items(0).SubItems(2).Text))
+            Assert.Equal(power.ToString, Ui(Function() d.lvwAntennas.Items(0).SubItems(2).Text))
         Next
-        Later(d, Sub() d.btnDelete.PerformClick())
-        AnswerYes(d, "Delete Antenna?")
-        WaitFor(Function() antenna() Is Nothing AndAlso Ui(d, Function() d.lvwAntennas.Items.Count = 0), 10)
-        Ui(d, Sub() d.btnClose.PerformClick())
+        Later(Sub() d.btnDelete.PerformClick())
+        AnswerYes("Delete Antenna?")
+        WaitFor(Function() antenna() Is Nothing AndAlso Ui(Function() d.lvwAntennas.Items.Count = 0), 10)
+        Ui(Sub() d.btnClose.PerformClick())
         Close(m)
     End Sub
 
@@ -117,25 +117,25 @@ Public Class CoreUITests
         Dim m = Open()
         Dim trayMgr = GetType(frmMain).GetField("m_SysTrayMgr", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m)
         Dim tray = DirectCast(GetType(MinToSysTrayMgr).GetField("NotifyIcon", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(trayMgr), NotifyIcon).ContextMenuStrip.Items
-        Ui(m, Sub()
+        Ui(Sub()
                   m.chkMinimizeToSysTray.Checked = True
                   tray(1).PerformClick()
               End Sub)
-        Assert.False(Ui(m, Function() m.Visible OrElse m.ShowInTaskbar))
-        Ui(m, Sub() tray(0).PerformClick())
-        Assert.True(Ui(m, Function() m.Visible AndAlso m.WindowState = FormWindowState.Normal))
-        Ui(m, Sub() m.chkKeepWindowOnTop.Checked = True)
-        Assert.True(Ui(m, Function() m.TopMost))
-        Ui(m, Sub() m.mnuHelpAbout.PerformClick())
-        Dim about = Dialog(Of AboutBox)(m)
-        Ui(about, Sub() about.Close())
+        Assert.False(Ui(Function() m.Visible OrElse m.ShowInTaskbar))
+        Ui(Sub() tray(0).PerformClick())
+        Assert.True(Ui(Function() m.Visible AndAlso m.WindowState = FormWindowState.Normal))
+        Ui(Sub() m.chkKeepWindowOnTop.Checked = True)
+        Assert.True(Ui(Function() m.TopMost))
+        Ui(Sub() m.mnuHelpAbout.PerformClick())
+        Dim about = Dialog(Of AboutBox)()
+        Ui(Sub() about.Close())
         Dim b As New Rectangle(40, 50, 700, 380)
-        Ui(m, Sub() m.Bounds = b)
+        Ui(Sub() m.Bounds = b)
         Close(m)
         m = Open()
-        Assert.Equal(b, Ui(m, Function() m.Bounds))
-        Assert.True(Ui(m, Function() m.TopMost AndAlso m.chkMinimizeToSysTray.Checked))
-        Ui(m, Sub()
+        Assert.Equal(b, Ui(Function() m.Bounds))
+        Assert.True(Ui(Function() m.TopMost AndAlso m.chkMinimizeToSysTray.Checked))
+        Ui(Sub()
                   m.chkKeepWindowOnTop.Checked = False
                   m.chkMinimizeToSysTray.Checked = False
               End Sub)
@@ -150,7 +150,7 @@ Public Class CoreUITests
         App.Configuration.PathToTVNC = script
         Dim m = Open()
         WaitFor(Function() Row(m, "S1") IsNot Nothing, 30)
-        Ui(m, Sub()
+        Ui(Sub()
                   Dim r = Row(m, "S1")
                   m.dgvStationStatus.CurrentCell = r.Cells(3)
                   GetType(DataGridView).GetMethod("OnCellContentDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m.dgvStationStatus, {New DataGridViewCellEventArgs(3, r.Index)})
