@@ -26,6 +26,9 @@ Public Class TagInitialization
     Private ReadOnly _tagInitTableDependency As SqlTableDependency(Of TagInit2020)
     Private gSqlTableDependency As String
     Sub New()
+        _tagInitTableDependency = New SqlTableDependency(Of TagInit2020)(GetLocalConnectionString(), "TagInit2020")
+        AddHandler _tagInitTableDependency.OnChanged, AddressOf mSqlTableDependency_RecordChanged
+        _tagInitTableDependency.Start()
     End Sub
 
     'Handle the SqlDependency RecordChanged event
@@ -84,6 +87,7 @@ Public Class TagInitialization
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         ' Repeated calls only set the flag once.
         If Not Me.disposedValue Then
+            _tagInitTableDependency.Stop()
 
             Me.disposedValue = True
         End If
