@@ -382,7 +382,7 @@ Public Class FrmMain
 #Region "Password"
     ''' <summary>
     ''' Returns True only when the dialog returns OK and the hash matches. A wrong password and a
-    ''' cancel both call StartRFID and return False, and Cancelled is set only on cancel. An
+    ''' cancel both let reading go on and return False, and Cancelled is set only on cancel. An
     ''' exception is logged and also returns False.
     ''' </summary>
     Protected Function CheckPasswordEntry(ByVal EncryptedValidPassword As String, Optional ByRef Cancelled As Boolean = False) As Boolean
@@ -396,12 +396,12 @@ Public Class FrmMain
 
                     Else
                         MessageBox.Show("The password is not correct.", "Password Error", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                        StartRFID()
+                        mReaderCanError = True
 
                     End If
                 Else
                     Cancelled = True
-                    StartRFID()
+                    mReaderCanError = True
 
                 End If
             End Using
@@ -520,7 +520,7 @@ Public Class FrmMain
             AppLogger.LogMsg(LogLevel.Info, "StartRFID: Enabling Read")
 
             RfidController.EnableRead(LLRPControl.CtrlEventId.EnableRead)
-            btnClear.Enabled = False
+            btnClear.Enabled = True
         End If
 
         ' This arms the startup check. If no connect event cancels tmrReaderStartupExpire within
@@ -993,7 +993,7 @@ Public Class FrmMain
                     AppLogger.LogMsg(LogLevel.Info, "mCoreCtrl_AuthenticationChanged", "Enabling Read")
 
                     RfidController.EnableRead(LLRPControl.CtrlEventId.EnableRead)
-                    btnClear.Enabled = False
+                    btnClear.Enabled = True
                 End If
 
             Else
