@@ -4,6 +4,7 @@ Imports System.ServiceModel.Channels
 Imports System.Text.RegularExpressions
 Imports RenleTro.Logger
 Imports RenleTro.Melrefen.Core
+Imports RenleTro.RFID.EPCglobal.TDS
 
 ''' <summary>
 ''' The main service: stations log on with their activation key and get a token for every later
@@ -99,7 +100,10 @@ Public Class DrabeViaCoreService
                                      End Function, Function(c, m) New CoreResponse(c, m))
     End Function
 
+    ''' <summary>Stations log a tag as its full hex; a key that parses as a tag (a URI, say) is asked for in that form.</summary>
     Public Function GetObservationByEPC(ByVal AuthToken As String, ByVal EPC As String) As ObservationLogListResponse Implements ICoreService.GetObservationByEPC
+        Dim tag As EPCEncoding = Nothing
+        If EPCEncodingFactory.TryParse(EPC, tag) Then EPC = tag.GetHexStringFull
         Return ForStation(AuthToken, Function(stn)
                                          Dim list = Query(Of Observation)("SELECT * FROM ObservationLog WHERE EPCData = @EPC ORDER BY ObservationTime", New With {EPC})
                                          Return New ObservationLogListResponse With {.ListCnt = list.Count, .ObservationList = list}

@@ -62,6 +62,8 @@ Public Class SvcMain
       ' Opened only after the main host succeeds. If the main host throws, this host stays
       ' closed.
       mCoreUIHost.Open()
+      ' Mono's ServiceHost.Open leaves an ambient transaction on this thread: SQL opened here would join it and keep the database locked.
+      System.Transactions.Transaction.Current = Nothing
 
       AppLogger.LogMsgUncond(LogLevel.eOpInfo, "DrabeViaCoreUIService is UP. Host loading is complete")
 
@@ -129,7 +131,7 @@ Public Class SvcMain
   <DebuggerStepThrough()>
   Private Sub InitializeComponent()
     components = New System.ComponentModel.Container()
-    ServiceName = "DrabeVia Spaces Core Service"
+    ServiceName = "DrabeVia-Melrefen"
   End Sub
 
 End Class
