@@ -1,0 +1,79 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.ServiceModel
+Imports DrabeVia.Melrefen.Core
+Imports RenleTro.Melrefen.Core
+Imports Xunit
+
+''' <summary>Starts the SQL Server stand-in on a free port with a new database and the schema, then the service as SvcMain starts it.</summary>
+Public Class CoreFixture
+    Implements IDisposable
+
+    Private ReadOnly mSql As Process
+    Private ReadOnly mSvc As New TestService
+
+    Private Class TestService : Inherits SvcMain
+        Sub Go()
+            OnStart(Nothing)
+        End Sub
+        Sub Halt()
+            OnStop()
+        End Sub
+    End Class
+
+    Public Sub New()
+        Dim port = TryPort(0), dir = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c) & "/"
+        mSql = Process.Start(New ProcessStartInfo("mono", $"""{dir}SqlServerStandIn.exe"" --port {port} ""{Path.GetTempFileName()}"" ""{dir}Schema.sql""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        mSql.StandardOutput.ReadLine()
+        With App.Configuration
+            .SQL_MELLELIO_DataSource = "127.0.0.1," & port
+            .SQL_MELLELIO_InitialCatalog = "Melrefen"
+            .SQL_MELLELIO_IntegratedSecurity = False
+            .SQL_MELLELIO_User = "melrefen"
+            .SQL_MELLELIO_Password = "melrefen"
+        End With
+        ' Other test runs host the service too: wait until its ports are free.
+        WaitFor(Function() TryPort(8731) > 0 AndAlso TryPort(8732) > 0, 300)
+        mSvc.Go()
+    End Sub
+
+    ''' <summary>The port a listener gets on 127.0.0.1 (0 for any free one), or 0 when it is taken.</summary>
+    Private Shared Function TryPort(port As Integer) As Integer
+        Try
+            Dim l As New TcpListener(IPAddress.Loopback, port)
+            l.Start()
+            port = CType(l.LocalEndpoint, IPEndPoint).Port
+            l.Stop()
+            Return port
+        Catch ex As SocketException
+            Return 0
+        End Try
+    End Function
+
+    Public Function Station() As CoreClient
+        Return New CoreClient(New InstanceContext(New CoreCallbackHandler), New NetTcpBinding(SecurityMode.None), New EndpointAddress("net.tcp://localhost:8731/DrabeViaCoreService"))
+    End Function
+
+    Public Function Admin() As CoreUIClient
+        Return New CoreUIClient(New InstanceContext(New CoreUICallbackHandler), New NetTcpBinding(SecurityMode.None), New EndpointAddress("net.tcp://localhost:8732/DrabeViaCoreUIService"))
+    End Function
+
+    Public Shared Sub WaitFor(cond As Func(Of Boolean), seconds As Integer)
+        Dim sw = Stopwatch.StartNew
+        Do Until cond()
+            Assert.True(sw.Elapsed.TotalSeconds < seconds, "timed out")
+            Threading.Thread.Sleep(500)
+        Loop
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mSvc.Halt()
+        mSql.Kill()
+    End Sub
+End Class
+
+<CollectionDefinition("Core")>
+Public Class CoreCollection
+    Implements ICollectionFixture(Of CoreFixture)
+End Class
