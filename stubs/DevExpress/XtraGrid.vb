@@ -73,6 +73,13 @@ Namespace DevExpress.XtraGrid
         ' Rebuilds the DataGridView's columns from the main view and binds it to DataSource/DataMember.
         Friend Sub Bind()
             If mInit Then Return
+            ' As WinForms' own grid does: a source still in its BeginInit is bound once it is initialised.
+            Dim pending = TryCast(mDataSource, ISupportInitializeNotification)
+            If pending IsNot Nothing AndAlso Not pending.IsInitialized Then
+                RemoveHandler pending.Initialized, AddressOf Rebind
+                AddHandler pending.Initialized, AddressOf Rebind
+                Return
+            End If
             Dim view = TryCast(mMainView, GridView)
             Grid.DataSource = Nothing
             Grid.DataMember = ""
@@ -91,6 +98,10 @@ Namespace DevExpress.XtraGrid
             End If
             Grid.DataSource = mDataSource
             Grid.DataMember = mDataMember
+        End Sub
+
+        Private Sub Rebind(sender As Object, e As EventArgs)
+            Bind()
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit

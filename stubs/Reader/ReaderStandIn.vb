@@ -1,6 +1,7 @@
 ' A stand-in for an RFID reader device: listens on 127.0.0.1 and speaks a plain line protocol of its own.
 ' Start: mono ReaderStandIn.exe <tags file> [port=5084] [id=<reader EPC hex>] [serial=<serial>] [antennas=4]
 ' Tags file, one tag a line ('#' starts a comment): <EPC hex> <antenna> <RSSI dBm> [<TID hex>]; re-read each round.
+' The EPC hex may start with its own Gen2 PC word (full hex, as a non-EPC tag needs); else the PC holds the length only.
 ' Protocol (lines): the client sends a command, the reader answers "OK [data]", "ERR <status> <text>" or
 ' "ERROR_MESSAGE <status> <text>"; unasked, the reader sends "EVENT CONNECTION|ROSPEC|ANTENNA|CLOSE ..."
 ' and, while a ROSpec is enabled, "TAG <antenna> <rssi> <PC hex> <EPC hex> [tid=<TID hex>]".
@@ -174,6 +175,7 @@ Module ReaderStandIn
 					If f.Length < 3 OrElse f(0).Length Mod 4 <> 0 OrElse Not f(0).All(AddressOf Uri.IsHexDigit) OrElse Not Integer.TryParse(f(1), ant) OrElse Not Integer.TryParse(f(2), rssi) OrElse Not f.Skip(3).Take(1).All(Function(t) t.All(AddressOf Uri.IsHexDigit)) Then Continue For
 					Dim epc = f(0).ToUpper()
 					Dim pc = ((epc.Length \ 4) << 11).ToString("X4")
+					If (Convert.ToUInt16(epc.Substring(0, 4), 16) >> 11) = epc.Length \ 4 - 1 Then pc = epc.Substring(0, 4) : epc = epc.Substring(4)
 					For Each s In Specs.Values.Where(Function(x) x.Enabled AndAlso (x.Antennas.Contains(0) OrElse x.Antennas.Contains(ant)))
 						If ant > CInt(Opt("antennas")) OrElse rssi < RxSens(If(s.RxIndex.ContainsKey(ant), s.RxIndex(ant), DefaultRxIndex)) Then Continue For
 						Send(String.Format("TAG {0} {1} {2} {3}{4}", ant, rssi, pc, epc, If(f.Length > 3, " tid=" & f(3), "")))
