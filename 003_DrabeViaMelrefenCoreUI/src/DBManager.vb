@@ -13,11 +13,11 @@ Public Class DBManager
         Dim client As CoreUIClient = Nothing
 
         Try
-            ' A new client is opened per call: Close on success, Abort on failure, since closing a
-            ' faulted channel throws.
+            ' A new client is opened per call and aborted after it: Mono never completes Close on a
+            ' duplex net.tcp channel (it times out after a minute), and the call is done by then.
             client = New CoreUIClient(ctxins, App.Configuration.CoreEndpointName)
             Dim Result = client.GetStationList()
-            client.Close()
+            client.Abort()
 
             Return Result
         Catch ex As Exception
@@ -37,7 +37,7 @@ Public Class DBManager
         Try
             client = New CoreUIClient(ctxins, App.Configuration.CoreEndpointName)
             bRet = client.UpdateStation(StnInfo)
-            client.Close()
+            client.Abort()
         Catch ex As Exception
             client.Abort()
             AppLogger.LogMsg(LogLevel.Error, "Serious error occurred during UpdateStation()", ex)
@@ -53,7 +53,7 @@ Public Class DBManager
         Try
             client = New CoreUIClient(ctxins, App.Configuration.CoreEndpointName)
             bRet = client.InsertStation(StnInfo)
-            client.Close()
+            client.Abort()
         Catch ex As Exception
             AppLogger.LogMsg(LogLevel.Error, "Serious error occurred during InsertStation()", ex)
             client.Abort()
@@ -69,7 +69,7 @@ Public Class DBManager
         Try
             client = New CoreUIClient(ctxins, App.Configuration.CoreEndpointName)
             bRet = client.DeleteStation(LineNumber)
-            client.Close()
+            client.Abort()
         Catch ex As Exception
             AppLogger.LogMsg(LogLevel.Error, "Serious error occurred during DeleteStation()", ex)
             client.Abort()

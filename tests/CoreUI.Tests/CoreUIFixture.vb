@@ -10,7 +10,7 @@ Imports Westwind.Utilities.Configuration
 Imports Xunit
 
 ''' <summary>Starts the SQL Server stand-in on a new database and the core's hosts as SvcMain starts them (ports of
-''' App.config), with station S1 logged on once from 127.0.0.1; the window watches a service named for this run.
+''' App.config), with station S1 at 127.0.0.1; the window watches a service named for this run.
 ''' Puts the window's settings file back afterwards.</summary>
 Public Class CoreUIFixture
     Implements IDisposable
@@ -53,8 +53,15 @@ Public Class CoreUIFixture
         ServiceRuns(True)
         Admin = New CoreUIClient(New InstanceContext(New CoreUICallbackHandler), App.Configuration.CoreEndpointName)
         Assert.True(Admin.InsertStation(New StationMaster With {.Name = "S1", .Description = "Gate_A", .ActivationKey = Key("S1"), .LicenseKey = "LIC1"}))
-        Dim stn As New CoreClient(New InstanceContext(New CoreCallbackHandler), New NetTcpBinding(SecurityMode.None), New EndpointAddress("net.tcp://localhost:8751/DrabeViaCoreService"))
-        stn.AuthenticateStation(Key("S1"))
+        ' The core keeps the address a station logs on from; here S1's is written straight to its row.
+        Using db As New SqlClient.SqlConnection($"Data Source=127.0.0.1,{port};Initial Catalog=Melrefen;User ID=melrefen;Password=melrefen;Enlist=false"),
+              cmd As New SqlClient.SqlCommand("UPDATE StationMaster SET IPAddress = @ip WHERE Name = @name", db)
+            cmd.Parameters.AddWithValue("@ip", "127.0.0.1")
+            cmd.Parameters.AddWithValue("@name", "S1")
+            db.Open()
+            cmd.ExecuteNonQuery()
+        End Using
+        Admin.UpdateStationList()
         WaitFor(Function() Admin.GetAllStations.Any(Function(s) s.Name = "S1" AndAlso s.IPAddress = "127.0.0.1"), 30)
     End Sub
 
@@ -68,10 +75,10 @@ Public Class CoreUIFixture
         Return Convert.ToBase64String(Text.Encoding.UTF8.GetBytes(name & "hash|1"))
     End Function
 
-    Public Shared Sub WaitFor(cond As Func(Of Boolean), seconds As Integer)
+    Public Shared Sub WaitFor(cond As Func(Of Boolean), seconds As Integer, <Runtime.CompilerServices.CallerLineNumber> Optional line As Integer = 0)
         Dim sw = Stopwatch.StartNew
         Do Until cond()
-            Assert.True(sw.Elapsed.TotalSeconds < seconds, "timed out")
+            Assert.True(sw.Elapsed.TotalSeconds < seconds, "timed out, line " & line)
             Thread.Sleep(300)
         Loop
     End Sub

@@ -59,6 +59,7 @@ Public Class CoreUITests
             Next
             WaitFor(Function() e.IsDisposed, 10)
         Next
+        Assert.Equal(3, Ui(Function() d.lvwStations.Items.Count))
         Assert.Equal({"S1", "T1", "T2"}, F.Admin.GetStationList.Select(Function(s) s.Name).OrderBy(Function(s) s))
 
         Pick(d.lvwStations, "S1")
@@ -69,8 +70,8 @@ Public Class CoreUITests
                    ed.btnOK.PerformClick()
                End Sub)
         WaitFor(Function() ed.IsDisposed, 10)
-        Assert.Equal("Gate_B", F.Admin.GetStationList.Single(Function(s) s.Name = "S1").Description)
         Assert.Equal("127.0.0.1", Ui(Function() d.lvwStations.SelectedItems(0).SubItems(2).Text))
+        Assert.Equal("Gate_B", F.Admin.GetStationList.Single(Function(s) s.Name = "S1").Description)
 
         Pick(d.lvwStations, "T2")
         Later(Sub() d.btnDelete.PerformClick())
@@ -101,13 +102,14 @@ Public Class CoreUITests
                       e.btnOK.PerformClick()
                   End Sub)
             WaitFor(Function() e.IsDisposed, 10)
+            Assert.Equal(power.ToString, Ui(Function() d.lvwAntennas.Items(0).SubItems(2).Text))
             Assert.Equal(3, antenna().AntennaID)
             Assert.Equal(power, antenna().TxPower)
-            Assert.Equal(power.ToString, Ui(Function() d.lvwAntennas.Items(0).SubItems(2).Text))
         Next
         Later(Sub() d.btnDelete.PerformClick())
         AnswerYes("Delete Antenna?")
-        WaitFor(Function() antenna() Is Nothing AndAlso Ui(Function() d.lvwAntennas.Items.Count = 0), 10)
+        WaitFor(Function() Ui(Function() d.lvwAntennas.Items.Count = 0), 10)
+        Assert.Null(antenna())
         Ui(Sub() d.btnClose.PerformClick())
         Close(m)
     End Sub
