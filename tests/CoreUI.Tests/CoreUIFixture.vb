@@ -15,10 +15,10 @@ Imports Xunit
 Public Class CoreUIFixture
     Implements IDisposable
 
-    Private ReadOnly mLock, mConfigFile, mConfig As String
-    Private ReadOnly mSql As Process
+    Private mLock, mConfigFile, mConfig As String
+    Private mSql As Process
     Private ReadOnly mSvc As New TestService
-    Public ReadOnly Admin As CoreUIClient
+    Public Admin As CoreUIClient
 
     Private Class TestService : Inherits Core.SvcMain
         Sub Go()
@@ -30,6 +30,15 @@ Public Class CoreUIFixture
     End Class
 
     Public Sub New()
+        Try
+            Start()
+        Catch
+            Dispose()
+            Throw
+        End Try
+    End Sub
+
+    Private Sub Start()
         mConfigFile = DirectCast(App.Configuration.Provider, ConfigurationFileConfigurationProvider(Of AppConfig)).ConfigurationFile
         mConfig = If(File.Exists(mConfigFile), File.ReadAllText(mConfigFile), Nothing)
         Dim l As New TcpListener(IPAddress.Loopback, 0)
@@ -136,10 +145,11 @@ Public Class CoreUIFixture
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        mSvc.Halt()
-        mSql.Kill()
-        ServiceRuns(False)
+        mSql?.Kill()
         If mConfig Is Nothing Then File.Delete(mConfigFile) Else File.WriteAllText(mConfigFile, mConfig)
+        If mLock Is Nothing Then Return
+        ServiceRuns(False)
+        mSvc.Halt()
     End Sub
 End Class
 
