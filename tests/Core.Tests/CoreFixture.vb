@@ -51,13 +51,9 @@ Public Class CoreFixture
         End Try
     End Function
 
-    Public Function Station() As CoreClient
-        Return New CoreClient(New InstanceContext(New CoreCallbackHandler), New NetTcpBinding(SecurityMode.None), New EndpointAddress("net.tcp://localhost:8731/DrabeViaCoreService"))
-    End Function
-
-    Public Function Admin() As CoreUIClient
-        Return New CoreUIClient(New InstanceContext(New CoreUICallbackHandler), New NetTcpBinding(SecurityMode.None), New EndpointAddress("net.tcp://localhost:8732/DrabeViaCoreUIService"))
-    End Function
+    ' One client of each for all tests: under Mono every open duplex channel holds a pool thread, which the idle timer needs.
+    Public ReadOnly Station As New CoreClient(New InstanceContext(New CoreCallbackHandler), New NetTcpBinding(SecurityMode.None), New EndpointAddress("net.tcp://localhost:8731/DrabeViaCoreService"))
+    Public ReadOnly Admin As New CoreUIClient(New InstanceContext(New CoreUICallbackHandler), New NetTcpBinding(SecurityMode.None), New EndpointAddress("net.tcp://localhost:8732/DrabeViaCoreUIService"))
 
     Public Shared Sub WaitFor(cond As Func(Of Boolean), seconds As Integer)
         Dim sw = Stopwatch.StartNew
@@ -68,6 +64,8 @@ Public Class CoreFixture
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Station.Abort()
+        Admin.Abort()
         mSvc.Halt()
         mSql.Kill()
     End Sub
