@@ -17,15 +17,15 @@ Public Class AppConfig
     Private Const DefaultPortalPurge = 180
     Private Const DefaultLogPurge = 180
 #Region "Defaults"
-    Private Const DefaultLOCAL_SQLNAPEXDataSource = "dbhost.example\SQLEXPRESS2019"
-    Private Const DefaultLOCAL_SQLNAPEXInitialCatalog = "DrabeVia_Melrefen"
+    Private Const DefaultLOCAL_SQLNAPEXDataSource = "127.0.0.1"
+    Private Const DefaultLOCAL_SQLNAPEXInitialCatalog = "Melrefen"
     ''' <summary>
-    ''' With integrated security on, the empty user and password below never reach the
+    ''' A SQL login (no integrated security here): the user and password below reach the
     ''' connection string.
     ''' </summary>
-    Private Const DefaultLOCAL_SQLNAPEXIntegratedSecurity = True
-    Private Const DefaultLOCAL_SQLNAPEXUser = ""
-    Private Const DefaultLOCAL_SQLNAPEXPassword = ""
+    Private Const DefaultLOCAL_SQLNAPEXIntegratedSecurity = False
+    Private Const DefaultLOCAL_SQLNAPEXUser = "melrefen"
+    Private Const DefaultLOCAL_SQLNAPEXPassword = "melrefen"
 
     Private Const DefaultSQLCustomerDataSource = "dbhost.example\SQLEXPRESS2019"
     Private Const DefaultSQLCustomerInitialCatalog = "DrabeVia_Melrefen"
