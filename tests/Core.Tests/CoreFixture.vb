@@ -10,35 +10,16 @@ Imports Xunit
 Public Class CoreFixture
     Implements IDisposable
 
-    Private ReadOnly mSql As Process
-    Private ReadOnly mSvc As New TestService
-
-    Private Class TestService : Inherits SvcMain
-        Sub Go()
-            OnStart(Nothing)
-        End Sub
-        Sub Halt()
-            OnStop()
-        End Sub
-    End Class
+    Private ReadOnly mSvc As New CoreHost
 
     Public Sub New()
-        Dim port = TryPort(0), dir = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c) & "/"
-        mSql = Process.Start(New ProcessStartInfo("mono", $"""{dir}SqlServerStandIn.exe"" --port {port} ""{Path.GetTempFileName()}"" ""{dir}Schema.sql""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        mSql.StandardOutput.ReadLine()
-        With App.Configuration
-            .SQL_MELLELIO_DataSource = "127.0.0.1," & port
-            .SQL_MELLELIO_InitialCatalog = "Melrefen"
-            .SQL_MELLELIO_IntegratedSecurity = False
-            .SQL_MELLELIO_User = "melrefen"
-            .SQL_MELLELIO_Password = "melrefen"
-        End With
+        mSvc.StartSql()
         ' Other test runs host the service too: wait until its ports are free.
         WaitFor(Function() TryPort(8731) > 0 AndAlso TryPort(8732) > 0, 300)
         mSvc.Go()
     End Sub
 
-    ''' <summary>The port a listener gets on 127.0.0.1 (0 for any free one), or 0 when it is taken.</summary>
+    ''' <summary>The port a listener gets on 127.0.0.1, or 0 when it is taken.</summary>
     Private Shared Function TryPort(port As Integer) As Integer
         Try
             Dim l As New TcpListener(IPAddress.Loopback, port)
@@ -67,7 +48,7 @@ Public Class CoreFixture
         Station.Abort()
         Admin.Abort()
         mSvc.Halt()
-        mSql.Kill()
+        mSvc.Sql.Kill()
     End Sub
 End Class
 

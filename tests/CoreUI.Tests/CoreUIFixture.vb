@@ -16,18 +16,8 @@ Public Class CoreUIFixture
     Implements IDisposable
 
     Private mLock, mConfigFile, mConfig As String
-    Private mSql As Process
-    Private ReadOnly mSvc As New TestService
+    Private ReadOnly mSvc As New CoreHost
     Public Admin As CoreUIClient
-
-    Private Class TestService : Inherits Core.SvcMain
-        Sub Go()
-            OnStart(Nothing)
-        End Sub
-        Sub Halt()
-            OnStop()
-        End Sub
-    End Class
 
     Public Sub New()
         Try
@@ -41,21 +31,7 @@ Public Class CoreUIFixture
     Private Sub Start()
         mConfigFile = DirectCast(App.Configuration.Provider, ConfigurationFileConfigurationProvider(Of AppConfig)).ConfigurationFile
         mConfig = If(File.Exists(mConfigFile), File.ReadAllText(mConfigFile), Nothing)
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        Dim port = CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
-        Dim dir = AppDomain.CurrentDomain.BaseDirectory & "/"
-        mSql = Process.Start(New ProcessStartInfo("mono", $"""{dir}SqlServerStandIn.exe"" --port {port} ""{Path.GetTempFileName()}"" ""{dir}Schema.sql""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        mSql.StandardOutput.ReadLine()
-        Threading.Tasks.Task.Run(AddressOf mSql.StandardOutput.ReadToEnd)
-        With Core.App.Configuration
-            .SQL_MELLELIO_DataSource = "127.0.0.1," & port
-            .SQL_MELLELIO_InitialCatalog = App.Configuration.SQL_MELLELIO_InitialCatalog
-            .SQL_MELLELIO_IntegratedSecurity = False
-            .SQL_MELLELIO_User = "melrefen"
-            .SQL_MELLELIO_Password = "melrefen"
-        End With
+        mSvc.StartSql()
         mSvc.Go()
         App.Configuration.ServiceNameHost = "CoreUITests" & Process.GetCurrentProcess.Id
         mLock = Path.Combine(Path.GetTempPath, App.Configuration.ServiceNameHost & ".lock")
@@ -63,7 +39,7 @@ Public Class CoreUIFixture
         Admin = New CoreUIClient(New InstanceContext(New CoreUICallbackHandler), App.Configuration.CoreEndpointName)
         Assert.True(Admin.InsertStation(New StationMaster With {.Name = "S1", .Description = "Gate_A", .ActivationKey = Key("S1"), .LicenseKey = "LIC1"}))
         ' The core keeps the address a station logs on from; here S1's is written straight to its row.
-        Using db As New SqlClient.SqlConnection($"Data Source=127.0.0.1,{port};Initial Catalog=Melrefen;User ID=melrefen;Password=melrefen;Enlist=false"),
+        Using db As New SqlClient.SqlConnection($"Data Source=127.0.0.1,{mSvc.SqlPort};Initial Catalog=Melrefen;User ID=melrefen;Password=melrefen;Enlist=false"),
               cmd As New SqlClient.SqlCommand("UPDATE StationMaster SET IPAddress = @ip WHERE Name = @name", db)
             cmd.Parameters.AddWithValue("@ip", "127.0.0.1")
             cmd.Parameters.AddWithValue("@name", "S1")
@@ -145,7 +121,7 @@ Public Class CoreUIFixture
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        mSql?.Kill()
+        mSvc.Sql?.Kill()
         If mConfig Is Nothing Then File.Delete(mConfigFile) Else File.WriteAllText(mConfigFile, mConfig)
         If mLock Is Nothing Then Return
         ServiceRuns(False)

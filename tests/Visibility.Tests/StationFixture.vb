@@ -19,17 +19,8 @@ Public Class StationFixture
     Public ReadOnly TagsFile As String = Path.GetTempFileName()
     Public ReadOnly SettingsFile As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "DrabeVia", "Melrefen", "Visibility.xml")
     Public ReadOnly Main As FrmMain
-    Private mSql, mReader As Process, mSvcUp As Boolean
-    Private ReadOnly mSvc As New TestService
-
-    Private Class TestService : Inherits DrabeVia.Melrefen.Core.SvcMain
-        Sub Go()
-            OnStart(Nothing)
-        End Sub
-        Sub Halt()
-            OnStop()
-        End Sub
-    End Class
+    Private mReader As Process, mSvcUp As Boolean
+    Private ReadOnly mSvc As New CoreHost
 
     Public Sub New()
         Try
@@ -42,24 +33,13 @@ Public Class StationFixture
     End Sub
 
     Private Sub Start()
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        Dim port = CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
-        mSql = Run("SqlServerStandIn.exe", $"--port {port} ""{Path.GetTempFileName()}"" ""{Path.Combine(Dir(), "Schema.sql")}""")
-        With DrabeVia.Melrefen.Core.App.Configuration
-            .SQL_MELLELIO_DataSource = "127.0.0.1," & port
-            .SQL_MELLELIO_InitialCatalog = "Melrefen"
-            .SQL_MELLELIO_IntegratedSecurity = False
-            .SQL_MELLELIO_User = "melrefen"
-            .SQL_MELLELIO_Password = "melrefen"
-        End With
+        mSvc.StartSql()
         mSvc.Go()
         mSvcUp = True
         Dim admin As New CoreUIClient(New InstanceContext(New CoreUICallbackHandler), New NetTcpBinding(SecurityMode.None), New EndpointAddress("net.tcp://localhost:8742/DrabeViaCoreUIService"))
         Assert.True(admin.InsertStation(New StationMaster With {.Name = Station, .StationType = "Visibility", .ActivationKey = Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("370000000042-EPC 96 00000000000000000000BEEF"))}))
         SetTags(Inventory.GetHexStringFull, Listing.GetHexStringFull, Sgtin)
-        mReader = Run("ReaderStandIn.exe", $"""{TagsFile}"" id=00000000000000000000BEEF serial=370000000042")
+        mReader = CoreHost.RunStandIn("ReaderStandIn.exe", $"""{TagsFile}"" id=00000000000000000000BEEF serial=370000000042")
         File.Delete(SettingsFile)
         App.Configuration.StationName = Station
         App.Configuration.Time_Reset_Count = 5
@@ -69,17 +49,6 @@ Public Class StationFixture
         ui.Start()
         WaitFor(Function() Application.OpenForms.OfType(Of FrmMain).Any, 30)
     End Sub
-
-    Private Shared Function Dir() As String
-        Return AppDomain.CurrentDomain.BaseDirectory
-    End Function
-
-    Private Shared Function Run(exe As String, args As String) As Process
-        Dim p = Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(Dir(), exe)}"" {args}") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        p.StandardOutput.ReadLine()
-        Threading.Tasks.Task.Run(AddressOf p.StandardOutput.ReadToEnd)
-        Return p
-    End Function
 
     ''' <summary>The tags the reader reports from its next round on: full hex, antenna 1, RSSI -50.</summary>
     Public Sub SetTags(ParamArray hex As String())
@@ -126,7 +95,7 @@ Public Class StationFixture
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each p In {mReader, mSql}
+        For Each p In {mReader, mSvc.Sql}
             If p IsNot Nothing AndAlso Not p.HasExited Then p.Kill()
         Next
         If mSvcUp Then mSvc.Halt()
