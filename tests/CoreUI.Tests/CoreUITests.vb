@@ -157,7 +157,7 @@ Public Class CoreUITests
                   m.dgvStationStatus.CurrentCell = r.Cells(3)
                   GetType(DataGridView).GetMethod("OnCellContentDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m.dgvStationStatus, {New DataGridViewCellEventArgs(3, r.Index)})
               End Sub)
-        WaitFor(Function() File.Exists(script & ".args"), 10)
+        WaitFor(Function() File.Exists(script & ".args") AndAlso New FileInfo(script & ".args").Length > 0, 10)
         Assert.Equal("127.0.0.1:5000 -viewonly", File.ReadAllText(script & ".args").Trim)
         Close(m)
         File.Delete(script)
