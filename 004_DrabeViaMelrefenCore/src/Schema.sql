@@ -22,7 +22,8 @@ CREATE TABLE AntennaMaster (
     Enabled BIT,
     TagMgrTimeOut INT,
     TagMgrDupTime INT,
-    TimeStamp DATETIME
+    TimeStamp DATETIME,
+    UNIQUE (StationName, AntennaID)
 );
 CREATE TABLE ObservationLog (
     RecordId BIGINT IDENTITY(1,1) PRIMARY KEY,

@@ -106,10 +106,23 @@ Public Class CoreUITests
             Assert.Equal(3, antenna().AntennaID)
             Assert.Equal(power, antenna().TxPower)
         Next
+        ' New with antenna 3's ID adds nothing; with a free ID it adds that antenna.
+        For Each id In {3, 4}
+            Later(Sub() d.btnNew.PerformClick())
+            Dim e = Dialog(Of frmAntennaEdit)()
+            Ui(Sub()
+                      e.nudAntennaID.Value = id
+                      e.btnOK.PerformClick()
+                  End Sub)
+            WaitFor(Function() e.IsDisposed, 10)
+        Next
+        Assert.Equal({"3", "4"}, Ui(Function() d.lvwAntennas.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray))
+        Assert.Equal({3, 4}, F.Admin.GetAntennaMasterList("S1").Select(Function(a) a.AntennaID).OrderBy(Function(i) i))
+        ' Deleting the selected new antenna leaves antenna 3 as it was.
         Later(Sub() d.btnDelete.PerformClick())
         AnswerYes("Delete Antenna?")
-        WaitFor(Function() Ui(Function() d.lvwAntennas.Items.Count = 0), 10)
-        Assert.Null(antenna())
+        WaitFor(Function() Ui(Function() d.lvwAntennas.Items.Count = 1), 10)
+        Assert.Equal(25D, antenna().TxPower)
         Ui(Sub() d.btnClose.PerformClick())
         Close(m)
     End Sub
