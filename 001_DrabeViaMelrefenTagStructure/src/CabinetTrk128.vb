@@ -446,7 +446,7 @@ Partial Public Class CabinetTrk128
 		Dim EPC As TDS.EPCEncoding = Nothing
 		Dim AlderexTag As CabinetTrk128 = Nothing
 		EPC = TryConvertTagHexToEPCEncoding(HexString)
-		If EPC IsNot Nothing Then
+		If EPC IsNot Nothing AndAlso IsValidGen2PC(EPC.ProtocolControl) Then
 			AlderexTag = New CabinetTrk128(EPC.ProtocolControl, EPC.GetEPCData)
 		End If
 		' Unlike the data and raw URI converters, this one also returns Nothing when the decoded

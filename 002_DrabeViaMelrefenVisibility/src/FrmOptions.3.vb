@@ -114,14 +114,14 @@ Partial Public Class FrmOptions
          BigMessageBox.Show("Minimum 1 Zeichen!", "Kernel Name", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
          ' The tab is selected before Select(), because a control on a hidden tab page cannot take
          ' focus.
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpCore")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabGeneral")
          txtCoreEndpointName.Select()
          Return False
       End If
 
       If _formValidator.IsControlValid(txtStationName) = False Then
          BigMessageBox.Show("Minimum 1 Zeichen!", "Stationsname", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpCore")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabGeneral")
          txtStationName.Select()
          Return False
       End If
@@ -129,7 +129,7 @@ Partial Public Class FrmOptions
 
       If _formValidator.IsControlValid(txtTagCountResetTimer) = False Then
          BigMessageBox.Show("Zahl zwischen 1 und 24!", "TagCount Timer", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpCore")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabGeneral")
          txtTagCountResetTimer.Select()
          Return False
       End If
@@ -149,46 +149,46 @@ Partial Public Class FrmOptions
 
       If _formValidator.IsControlValid(txtAnt1RFIDPower) = False Then
          BigMessageBox.Show("Zahl zwischen 0 und 29 für Antennenausgangsleistung!", "Antennenausgangsleistung 1", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpAntPower")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabRFIDReader")
          txtAnt1RFIDPower.Select()
          Return False
       End If
       If _formValidator.IsControlValid(txtAnt2RFIDPower) = False Then
          BigMessageBox.Show("Zahl zwischen 0 und 29 für Antennenausgangsleistung!", "Antennenausgangsleistung 2", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpAntPower")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabRFIDReader")
          txtAnt2RFIDPower.Select()
          Return False
       End If
       If _formValidator.IsControlValid(txtAnt3RFIDPower) = False Then
          BigMessageBox.Show("Zahl zwischen 0 und 29 für Antennenausgangsleistung!", "Antennenausgangsleistung 3", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpAntPower")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabRFIDReader")
          txtAnt3RFIDPower.Select()
          Return False
       End If
       If _formValidator.IsControlValid(txtAnt4RFIDPower) = False Then
          BigMessageBox.Show("Zahl zwischen 0 und 29 für Antennenausgangsleistung!", "Antennenausgangsleistung 4", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpAntPower")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabRFIDReader")
          txtAnt4RFIDPower.Select()
          Return False
       End If
 
       If _formValidator.IsControlValid(txtAnt5RFIDPower) = False Then
          BigMessageBox.Show("Zahl zwischen 0 und 29 für Antennenausgangsleistung!", "Antennenausgangsleistung 5", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpAntPower")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabRFIDReader")
          txtAnt5RFIDPower.Select()
          Return False
       End If
 
       If _formValidator.IsControlValid(txtAnt6RFIDPower) = False Then
          BigMessageBox.Show("Zahl zwischen 0 und 29 für Antennenausgangsleistung!", "Antennenausgangsleistung 6", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpAntPower")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabRFIDReader")
          txtAnt6RFIDPower.Select()
          Return False
       End If
 
       If _formValidator.IsControlValid(txtAnt7RFIDPower) = False Then
          BigMessageBox.Show("Zahl zwischen 0 und 29 für Antennenausgangsleistung!", "Antennenausgangsleistung 7", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpAntPower")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabRFIDReader")
          txtAnt7RFIDPower.Select()
          Return False
       End If
@@ -196,67 +196,67 @@ Partial Public Class FrmOptions
       ' same as the separate If blocks above.
       If _formValidator.IsControlValid(txtAnt8RFIDPower) = False Then
          BigMessageBox.Show("Zahl zwischen 0 und 29 für Antennenausgangsleistung!", "Antennenausgangsleistung 8", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpAntPower")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabRFIDReader")
          txtAnt8RFIDPower.Select()
          Return False
 
       ElseIf _formValidator.IsControlValid(txtAnt1RxSensitivity) = False Then
          BigMessageBox.Show("Zahl zwischen -80 und -20 für Antennenempfindlichkeit!", "Antennenempfindlichkeit 1", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpAntPower")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabRFIDReader")
          txtAnt1RxSensitivity.Select()
          Return False
 
       ElseIf _formValidator.IsControlValid(txtAnt2RxSensitivity) = False Then
          BigMessageBox.Show("Zahl zwischen -80 und -20 für Antennenempfindlichkeit!", "Antennenempfindlichkeit 2", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpAntPower")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabRFIDReader")
          txtAnt2RxSensitivity.Select()
          Return False
 
       ElseIf _formValidator.IsControlValid(txtAnt3RxSensitivity) = False Then
          BigMessageBox.Show("Zahl zwischen -80 und -20 für Antennenempfindlichkeit!", "Antennenempfindlichkeit 3", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpAntPower")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabRFIDReader")
          txtAnt3RxSensitivity.Select()
          Return False
 
 
       ElseIf _formValidator.IsControlValid(txtAnt4RxSensitivity) = False Then
          BigMessageBox.Show("Zahl zwischen -80 und -20 für Antennenempfindlichkeit!", "Antennenempfindlichkeit 4", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpAntPower")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabRFIDReader")
          txtAnt4RxSensitivity.Select()
          Return False
 
 
       ElseIf _formValidator.IsControlValid(txtAnt5RxSensitivity) = False Then
          BigMessageBox.Show("Zahl zwischen -80 und -20 für Antennenempfindlichkeit!", "Antennenempfindlichkeit 5", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpAntPower")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabRFIDReader")
          txtAnt5RxSensitivity.Select()
          Return False
 
 
       ElseIf _formValidator.IsControlValid(txtAnt6RxSensitivity) = False Then
          BigMessageBox.Show("Zahl zwischen -80 und -20 für Antennenempfindlichkeit!", "Antennenempfindlichkeit 6", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpAntPower")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabRFIDReader")
          txtAnt6RxSensitivity.Select()
          Return False
 
 
       ElseIf _formValidator.IsControlValid(txtAnt7RxSensitivity) = False Then
          BigMessageBox.Show("Zahl zwischen -80 und -20 für Antennenempfindlichkeit!", "Antennenempfindlichkeit 7", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpAntPower")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabRFIDReader")
          txtAnt7RxSensitivity.Select()
          Return False
 
 
       ElseIf _formValidator.IsControlValid(txtAnt8RxSensitivity) = False Then
          BigMessageBox.Show("Zahl zwischen -80 und -20 für Antennenempfindlichkeit!", "Antennenempfindlichkeit 8", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpAntPower")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabRFIDReader")
          txtAnt8RxSensitivity.Select()
          Return False
 
       ElseIf Not _formValidator.IsControlValid(txtReaderIP) Then
 
          BigMessageBox.Show("Ungültige IP-Adresse!", "Lesegerät IP-Adresse", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
-         tbcPanels.SelectedTab = tbcPanels.TabPages("tpAntPower")
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabRFIDReader")
          txtReaderIP.Select()
          Return False
 

@@ -49,6 +49,7 @@ Public Class CoreFixture
         Admin.Abort()
         mSvc.Halt()
         mSvc.Sql.Kill()
+        mSvc.PutBackSettings()
     End Sub
 End Class
 

@@ -6,16 +6,15 @@ Imports System.Threading
 Imports DrabeVia.Melrefen
 Imports DrabeVia.Melrefen.CoreUI
 Imports RenleTro.Melrefen.Core
-Imports Westwind.Utilities.Configuration
 Imports Xunit
 
 ''' <summary>Starts the SQL Server stand-in on a new database and the core's hosts as SvcMain starts them (ports of
 ''' App.config), with station S1 at 127.0.0.1; the window watches a service named for this run.
-''' Puts the window's settings file back afterwards.</summary>
+''' Puts the settings files back afterwards.</summary>
 Public Class CoreUIFixture
     Implements IDisposable
 
-    Private mLock, mConfigFile, mConfig As String
+    Private mLock As String
     Private ReadOnly mSvc As New CoreHost
     Public Admin As CoreUIClient
 
@@ -29,8 +28,6 @@ Public Class CoreUIFixture
     End Sub
 
     Private Sub Start()
-        mConfigFile = DirectCast(App.Configuration.Provider, ConfigurationFileConfigurationProvider(Of AppConfig)).ConfigurationFile
-        mConfig = If(File.Exists(mConfigFile), File.ReadAllText(mConfigFile), Nothing)
         mSvc.StartSql()
         mSvc.Go()
         App.Configuration.ServiceNameHost = "CoreUITests" & Process.GetCurrentProcess.Id
@@ -122,7 +119,7 @@ Public Class CoreUIFixture
 
     Public Sub Dispose() Implements IDisposable.Dispose
         mSvc.Sql?.Kill()
-        If mConfig Is Nothing Then File.Delete(mConfigFile) Else File.WriteAllText(mConfigFile, mConfig)
+        mSvc.PutBackSettings()
         If mLock Is Nothing Then Return
         ServiceRuns(False)
         mSvc.Halt()

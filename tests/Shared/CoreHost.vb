@@ -9,6 +9,10 @@ Public Class CoreHost
 
     Public Sql As Process
     Public SqlPort As Integer
+    ''' <summary>The three programs' settings files as they were before the tests (Nothing: there was none), for PutBackSettings.</summary>
+    Private ReadOnly mSettings As Dictionary(Of String, String) = {"AppConfig.xml", "config.json", "Visibility.xml"}.Select(
+        Function(n) Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "DrabeVia", "Melrefen", n)).ToDictionary(
+        Function(f) f, Function(f) If(File.Exists(f), File.ReadAllText(f), Nothing))
 
     ''' <summary>Starts the SQL Server stand-in and points the core's settings at it with the SQL login.</summary>
     Public Sub StartSql()
@@ -32,6 +36,12 @@ Public Class CoreHost
 
     Public Sub Halt()
         OnStop()
+    End Sub
+
+    Public Sub PutBackSettings()
+        For Each s In mSettings
+            If s.Value Is Nothing Then File.Delete(s.Key) Else File.WriteAllText(s.Key, s.Value)
+        Next
     End Sub
 
     ''' <summary>Runs a stand-in of the test's output folder under mono; returns once it has printed its first line.</summary>

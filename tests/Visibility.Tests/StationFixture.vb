@@ -99,6 +99,7 @@ Public Class StationFixture
             If p IsNot Nothing AndAlso Not p.HasExited Then p.Kill()
         Next
         If mSvcUp Then mSvc.Halt()
+        mSvc.PutBackSettings()
     End Sub
 End Class
 

@@ -75,6 +75,18 @@ Public Class StationTests
         F.Close(F.Dialog("3s Visibility Import Timer"))
         Assert.True(F.Ui(Function() o.Visible))
         F.Ui(Sub() o.txtRescanResetTimer.Text = "12")
+        ' A bad value shows its own page, whichever page is up.
+        For Each bad In {(o.txtAnt1RFIDPower, o.btnGeneral, "Antennenausgangsleistung 1", "tabRFIDReader"), (o.txtTagCountResetTimer, o.btnRFIDReader, "TagCount Timer", "tabGeneral")}
+            Dim was = F.Ui(Function() bad.Item1.Text)
+            F.Ui(Sub()
+                     bad.Item1.Text = "abc"
+                     bad.Item2.PerformClick()
+                 End Sub)
+            F.Click(o.btnOK)
+            F.Close(F.Dialog(bad.Item3))
+            Assert.Equal(bad.Item4, F.Ui(Function() o.tbcPanels.SelectedTab?.Name))
+            F.Ui(Sub() bad.Item1.Text = was)
+        Next
         F.Ui(Sub()
                  o.btnSecurity.PerformClick()
                  o.txtCurrentPassword.Text = "melrefen"
