@@ -389,8 +389,11 @@ HaveExited:
 
             End If
         Catch
-            'If there is an error, abort the connection
-            _CrwCliSResp.Abort()
+            'If there is an error, abort the connection (Mono's Abort may connect again and throw)
+            Try
+                _CrwCliSResp.Abort()
+            Catch
+            End Try
         Finally
             _CrwCliSResp = Nothing
         End Try

@@ -53,6 +53,12 @@ Public Class CoreUIFixture
         If up Then File.WriteAllText(mLock, Process.GetCurrentProcess.Id.ToString) Else File.Delete(mLock)
     End Sub
 
+    ''' <summary>Closes the core's admin service, or opens it again with a new Admin client, as the old one went with its host.</summary>
+    Public Sub AdminServiceRuns(up As Boolean)
+        mSvc.AdminHostRuns(up)
+        If up Then Admin = New CoreUIClient(New InstanceContext(New CoreUICallbackHandler), App.Configuration.CoreEndpointName)
+    End Sub
+
     Public Shared Function Key(name As String) As String
         Return Convert.ToBase64String(Text.Encoding.UTF8.GetBytes(name & "hash|1"))
     End Function

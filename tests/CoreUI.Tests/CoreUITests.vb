@@ -39,6 +39,18 @@ Public Class CoreUITests
     End Sub
 
     <Fact>
+    Public Sub WindowOpenedBeforeTheAdminServiceConnectsOnceItIsUp()
+        F.AdminServiceRuns(False)
+        Dim m = Open()
+        ' The service counts as running, so the window's first subscribe is refused.
+        Threading.Thread.Sleep(5000)
+        Assert.Equal("Melrefen is Inactive", Ui(Function() m.tsslGalaxyTrackDBStatus.Text))
+        F.AdminServiceRuns(True)
+        WaitFor(Function() Row(m, "S1") IsNot Nothing AndAlso Ui(Function() m.tsslGalaxyTrackDBStatus.Text) = "Melrefen is Active", 30)
+        Close(m)
+    End Sub
+
+    <Fact>
     Public Sub EditStationsAddsEditsDeletesMovesAndRefusesBadEntries()
         Dim m = Open()
         WaitFor(Function() Ui(Function() m.mnuToolsEditStations.Enabled), 30)

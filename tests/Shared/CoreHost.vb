@@ -38,6 +38,14 @@ Public Class CoreHost
         OnStop()
     End Sub
 
+    ''' <summary>Closes the admin service's host, or opens a new one as OnStart does, while the rest of the core runs.</summary>
+    Public Sub AdminHostRuns(up As Boolean)
+        If Not up Then mCoreUIHost.Close() : Return
+        mCoreUIHost = New ServiceModel.ServiceHost(GetType(DrabeVia.Melrefen.Core.DrabeViaCoreUIService))
+        mCoreUIHost.Open()
+        Transactions.Transaction.Current = Nothing
+    End Sub
+
     Public Sub PutBackSettings()
         For Each s In mSettings
             If s.Value Is Nothing Then File.Delete(s.Key) Else File.WriteAllText(s.Key, s.Value)
