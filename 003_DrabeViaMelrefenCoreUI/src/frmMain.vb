@@ -1247,6 +1247,16 @@ Public Class frmMain
 #Region "StationMonitor States vs CORE service state"
 
     Private Sub ForceDatabaseUpdateToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ForceDatabaseUpdateToolStripMenuItem.Click
+        ' Have the CORE re-read its station list from
+        ' SQL, then add or refresh the rows as Edit
+        ' Stations does. Both calls do nothing while
+        ' the CORE is not connected.
+        If m_CoreUIClientCtrl IsNot Nothing Then
+            m_CoreUIClientCtrl.UpdateStationList()
+            For Each stnInfo As StationInfo In m_CoreUIClientCtrl.GetAllStations()
+                StnMstr_update(stnInfo)
+            Next
+        End If
     End Sub
 
 #End Region

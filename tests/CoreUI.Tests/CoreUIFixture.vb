@@ -36,15 +36,21 @@ Public Class CoreUIFixture
         Admin = New CoreUIClient(New InstanceContext(New CoreUICallbackHandler), App.Configuration.CoreEndpointName)
         Assert.True(Admin.InsertStation(New StationMaster With {.Name = "S1", .Description = "Gate_A", .ActivationKey = Key("S1"), .LicenseKey = "LIC1"}))
         ' The core keeps the address a station logs on from; here S1's is written straight to its row.
+        Sql("UPDATE StationMaster SET IPAddress = @p0 WHERE Name = @p1", "127.0.0.1", "S1")
+        Admin.UpdateStationList()
+        WaitFor(Function() Admin.GetAllStations.Any(Function(s) s.Name = "S1" AndAlso s.IPAddress = "127.0.0.1"), 30)
+    End Sub
+
+    ''' <summary>Runs a statement straight on the database, as another tool would; the values are @p0, @p1, ...</summary>
+    Public Sub Sql(text As String, ParamArray values() As Object)
         Using db As New SqlClient.SqlConnection($"Data Source=127.0.0.1,{mSvc.SqlPort};Initial Catalog=Melrefen;User ID=melrefen;Password=melrefen;Enlist=false"),
-              cmd As New SqlClient.SqlCommand("UPDATE StationMaster SET IPAddress = @ip WHERE Name = @name", db)
-            cmd.Parameters.AddWithValue("@ip", "127.0.0.1")
-            cmd.Parameters.AddWithValue("@name", "S1")
+              cmd As New SqlClient.SqlCommand(text, db)
+            For i = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, values(i))
+            Next
             db.Open()
             cmd.ExecuteNonQuery()
         End Using
-        Admin.UpdateStationList()
-        WaitFor(Function() Admin.GetAllStations.Any(Function(s) s.Name = "S1" AndAlso s.IPAddress = "127.0.0.1"), 30)
     End Sub
 
     ''' <summary>Shows the service to the window as running or stopped the way mono-service does: by a lock file

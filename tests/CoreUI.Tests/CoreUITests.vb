@@ -51,6 +51,18 @@ Public Class CoreUITests
     End Sub
 
     <Fact>
+    Public Sub ForceDatabaseUpdateShowsAStationAddedToTheDatabase()
+        Dim m = Open()
+        WaitFor(Function() Row(m, "S1") IsNot Nothing, 30)
+        F.Sql("INSERT INTO StationMaster (Name, Description, ActivationKey) VALUES (@p0, @p1, @p2)", "S9", "Gate_Z", Key("S9"))
+        Ui(Sub() m.ForceDatabaseUpdateToolStripMenuItem.PerformClick())
+        WaitFor(Function() Row(m, "S9") IsNot Nothing, 30)
+        Close(m)
+        Assert.True(F.Admin.DeleteStation("S9"))
+        F.Admin.UpdateStationList()
+    End Sub
+
+    <Fact>
     Public Sub EditStationsAddsEditsDeletesMovesAndRefusesBadEntries()
         Dim m = Open()
         WaitFor(Function() Ui(Function() m.mnuToolsEditStations.Enabled), 30)
