@@ -7,6 +7,9 @@ Namespace RenleTro.Threading
     Public MustInherit Class ThreadManager
         Private Shared sShutdownStarted As Boolean
         Private ReadOnly mShutdownEvent As New ManualResetEvent(False)
+        ''' <summary>Set by Run as the thread ends. WaitForShutdown waits on it, not on Thread.Join: Mono's Join with
+        ''' a timeout can crash the process (SIGSEGV) when the thread exits during the wait.</summary>
+        Private ReadOnly mEndedEvent As New ManualResetEvent(False)
         Private mThread As Thread
 
         Public MustOverride ReadOnly Property Name As String
@@ -38,6 +41,7 @@ Namespace RenleTro.Threading
 
         Public Sub Start()
             If IsRunning Then Return
+            mEndedEvent.Reset()
             mThread = New Thread(AddressOf Run) With {.IsBackground = True, .Name = Name}
             mThread.Start()
         End Sub
@@ -47,6 +51,8 @@ Namespace RenleTro.Threading
                 ThreadMain()
             Catch ex As Exception
                 AppLogger.LogMsgUncond(LogLevel.Critical, "{0} thread failed: {1}", Name, ex)
+            Finally
+                mEndedEvent.Set()
             End Try
         End Sub
 
@@ -56,8 +62,7 @@ Namespace RenleTro.Threading
 
         ''' <summary>True when the thread has ended (or never started) within timeoutMs (-1 waits forever).</summary>
         Public Function WaitForShutdown(timeoutMs As Integer) As Boolean
-            Dim t = mThread
-            Return t Is Nothing OrElse t.Join(timeoutMs)
+            Return mThread Is Nothing OrElse mEndedEvent.WaitOne(timeoutMs)
         End Function
 
         Public Function ShutdownWithWait(timeoutMs As Integer) As Boolean
