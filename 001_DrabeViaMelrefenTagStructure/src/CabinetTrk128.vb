@@ -384,6 +384,7 @@ Partial Public Class CabinetTrk128
 										MinSerialNbrSfxValue,
 										MaxSerialNbrSfxValue)
 		Catch ex As Exception
+			ret = False
 			Logger.AppLogger.LogMsg(Logger.LogLevel.Error,
 									NameOf(AlderexTags) & "." & NameOf(IsValid) & " EXCEPTION",
 									ex.Message & " Full Exception: " & ex.ToString)
@@ -604,7 +605,8 @@ Partial Public Class CabinetTrk128
 		If Not (TDS.Functions.GetNSIToggleBitFromPC(Gen2PC)) Then Return False
 		Dim AFI As Byte = TDS.Functions.GetAFIFromPC(Gen2PC)
 		Try
-			' if AFI conversion fails, invalid: 
+			' if AFI conversion fails, invalid; as in the constructor, only AFI 8 to 10 are taken:
+			If AFI < 8 OrElse AFI > 10 Then Return False
 			AFIToFilterValue(AFI)
 			Return True
 		Catch ex As Exception

@@ -53,8 +53,8 @@ Public Class CabinetTrk128Tests
     <Fact>
     Public Sub UnknownAfiIsRefused()
         Assert.Null(CabinetTrk128.TryConvertTagDataToCabinetTrk96(&H410BUS, Words))
-        Dim ex = Assert.Throws(Of ArgumentException)(Function() CabinetTrk128.TryConvertTagHexToCabinetTrk96("410B000020062D0041420123456789ABCDEF"))
-        Assert.Contains("0x410B", ex.Message)
+        Assert.Null(CabinetTrk128.TryConvertTagHexToCabinetTrk96("410B000020062D0041420123456789ABCDEF"))
+        Assert.False(CabinetTrk128.IsValidGen2PC(&H410BUS))
         ' A foreign tag (SGTIN-96) as the reader reports it, with its own PC word.
         Assert.Null(CabinetTrk128.TryConvertTagHexToCabinetTrk96("30003034257BF7194E4000001A85"))
     End Sub
