@@ -350,6 +350,9 @@ Public Class CoreClientControl
                     If Not Me._obsQue.IsEmpty() Then
                         Me.WriteQnToStore(Me._obsQue.Count)
                     End If
+                    If Not Me._obsQueShipping.IsEmpty() Then
+                        Me.WriteQSpngToStore(Me._obsQueShipping.Count)
+                    End If
                 Else
 
                     ' (a) Wait for a restart request
@@ -517,7 +520,7 @@ Public Class CoreClientControl
                                 froppers += 1
 
                                 If Me._obsStore.PeekNextShipping(shipID, shipObs) AndAlso _
-                                        shipReply IsNot Nothing AndAlso Not shipReply.IsError Then
+                                        Me.SendObs(shipObs, shipReply) AndAlso shipReply IsNot Nothing AndAlso Not shipReply.IsError Then
                                     Me._obsStore.DeleteShipping(shipID)
                                 End If
                             Loop
@@ -554,7 +557,7 @@ Public Class CoreClientControl
                                 froppers += 1
 
                                 Dim reply As CoreResponse = Nothing
-
+                                Me.SendObs(Me._obsQueShipping.Peek, reply)
                                 If reply IsNot Nothing AndAlso Not reply.IsError Then
                                     Me._obsQueShipping.Dequeue()
                                 End If

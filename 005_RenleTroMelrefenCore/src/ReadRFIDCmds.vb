@@ -229,6 +229,9 @@ Partial Public Class RFIDTagReadInfo
             Case ObservationType.PortalVisibility
                 Return "Pvis"
 
+            Case ObservationType.Deactivate
+                Return "Back"
+
             Case ObservationType.ItemRetrieved
                 Return "Rtrv"
             Case ObservationType.ItemRemoved

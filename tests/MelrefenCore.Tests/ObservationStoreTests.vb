@@ -31,6 +31,8 @@ Public Class ObservationStoreTests
         Assert.True(client.LogObservation(Obs("second")))
         Threading.Thread.Sleep(500)
         Assert.False(client.IsConnected())
+        ' Logged while the worker waits, so only the shutdown can store it.
+        Assert.True(client.LogObservation_Shipping(Obs("shipped")))
         Assert.True(client.ShutdownWithWait(10000))
 
         ' Restart: the new client recovers the store and, still offline, keeps it.
@@ -39,7 +41,19 @@ Public Class ObservationStoreTests
         Threading.Thread.Sleep(1000)
         Assert.True(client.ShutdownWithWait(10000))
 
-        Assert.Equal({"first", "second"}, Drain(New TagObservationStore(dir)))
+        Dim store As New TagObservationStore(dir), id As Integer, o As Observation = Nothing
+        Assert.Equal({"first", "second"}, Drain(store))
+        Assert.True(store.PeekNextShipping(id, o))
+        Assert.Equal("shipped", o.StationName)
+    End Sub
+
+    <Fact>
+    Public Sub ObservationTypeCodeReadsBackAsItsType()
+        For Each t As RFIDTagReadInfo.ObservationType In [Enum].GetValues(GetType(RFIDTagReadInfo.ObservationType))
+            Dim info As New RFIDTagReadInfo With {.ObsType = t}
+            info.SetObsType(info.ObsTypeAsCode)
+            Assert.Equal(t, info.ObsType)
+        Next
     End Sub
 
     <Fact>
