@@ -95,7 +95,6 @@ Public Class AppConfig
             .EncryptionKey = KeyAppConfig,
             .PropertiesToEncrypt = FieldsToEncrypt
         }
-        Provider.PropertiesToEncrypt = ""
         Return Provider
 
     End Function

@@ -33,7 +33,8 @@ Public Class DrabeViaCoreService
 
     Public Sub Subscribe() Implements ICoreService.Subscribe
         SyncLock Subscribers
-            Subscribers.Add(OperationContext.Current.GetCallbackChannel(Of ICoreServiceEvents))
+            Dim cb = OperationContext.Current.GetCallbackChannel(Of ICoreServiceEvents)
+            If Not Subscribers.Contains(cb) Then Subscribers.Add(cb)
         End SyncLock
     End Sub
 

@@ -145,9 +145,8 @@ Public Class DrabeViaCoreUIService
     Private Sub AddCallback(ByVal e As ICoreUIServiceEvents)
 
         SyncLock (Callbacks)
-            ' Duplicates are not checked, so a client that subscribes twice gets every event
-            ' twice.
-            If e IsNot Nothing Then Callbacks.Add(e)
+            ' A client that subscribes twice is listed once.
+            If e IsNot Nothing AndAlso Not Callbacks.Contains(e) Then Callbacks.Add(e)
         End SyncLock
     End Sub
 
@@ -155,8 +154,7 @@ Public Class DrabeViaCoreUIService
 
         SyncLock (Callbacks)
             Try
-                ' List.Remove takes out only the first match, so one Unsubscribe after two
-                ' Subscribes leaves one entry.
+                ' Each client is listed once, so one Unsubscribe takes it out.
                 Callbacks.Remove(e)
             Catch eex As Exception
             End Try

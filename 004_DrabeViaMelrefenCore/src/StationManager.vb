@@ -59,7 +59,9 @@ Public Class StationManager
   Public Function GetStationList() As List(Of StationInfo)
     Dim list As New List(Of StationInfo)
 
-    list.AddRange(mStnInfoList)
+    SyncLock Me.mStnInfoList
+      list.AddRange(mStnInfoList)
+    End SyncLock
     Return list
   End Function
 
@@ -158,6 +160,7 @@ Public Class StationManager
 
     CloseAllStations()
     RemoveAllStations()
+    mCheckForIdleStationsTimer?.Dispose()
 
     LogMsgUncond(LogLevel.Info, "StnMgrThread Terminated")
   End Sub
@@ -252,9 +255,6 @@ Public Class StationManager
                 'Notifies subscriber of STn Master Info is changes SvcMgr via SvcMgCoordinator for Client Service Event Management
                 RaiseEvent StationChanged(StationEventType.Modified, StnInfo)
               End If
-
-              'Notifies subscriber of STn Master Info is changes SvcMgr via SvcMgCoordinator for Client Service Event Management
-              RaiseEvent StationChanged(StationEventType.Modified, StnInfo)
 
               found = True
               Exit For

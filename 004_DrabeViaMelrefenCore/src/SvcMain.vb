@@ -90,9 +90,10 @@ Public Class SvcMain
   Protected Overrides Sub OnStop()
     EventLog.WriteEntry("DrabeVia Spaces Core Service is stopping", EventLogEntryType.Information)
 
-    ' Hosts are closed first, so client calls stop before SystemManager is shut down.
-    mCoreHost.Close()
-    mCoreUIHost.Close()
+    ' Hosts are closed first, so client calls stop before SystemManager is shut down. A host
+    ' that was never made or opened (debug mode, a failed start) is aborted instead.
+    If mCoreHost?.State = CommunicationState.Opened Then mCoreHost.Close() Else mCoreHost?.Abort()
+    If mCoreUIHost?.State = CommunicationState.Opened Then mCoreUIHost.Close() Else mCoreUIHost?.Abort()
     mTagInitialization?.Dispose()
 
     ' 5 * 1000 passes the value 5000.

@@ -116,7 +116,7 @@ Public Class SystemManager
         Return mEventCode.ToString
       Else
         ' & converts Data to its string form.
-        Return mEventCode.ToString & " Data: " & mData & " "
+        Return mEventCode.ToString & " Data: " & mData.ToString & " "
       End If
 
     End Function
@@ -182,13 +182,13 @@ Public Class SystemManager
         End If
 
         Try
-          If mEvents.IsEmpty = False Then
+          If mEvents IsNot Nothing AndAlso mEvents.IsEmpty = False Then
             Dim TagInit As TagInit2020 = Nothing
 
             AppLogger.LogMsg(LogLevel.eOpInfo, "System Manager Event Queue Count: {0}", mEvents.Count.ToString)
             Dim Evt As SysEvent = Nothing
             ' Peek leaves the event at the head while it is processed. If processing throws, the
-            ' Dequeue below is skipped and the same event is retried on the next pass.
+            ' Catch below removes it, so the events behind it are not blocked.
             Evt = mEvents.Peek()
             AppLogger.LogMsg(LogLevel.eOpInfo, "System Manager Event break point A")
             If Not (Evt Is Nothing) Then
@@ -212,6 +212,7 @@ Public Class SystemManager
           End If
         Catch ex As Exception
           AppLogger.LogMsgUncond(LogLevel.eOpError, "System Manager Process ThreadMain Peek loop error {0}", ex.Message)
+          If mEvents IsNot Nothing AndAlso Not mEvents.IsEmpty Then mEvents.Dequeue()
         End Try
       Loop
 
@@ -338,6 +339,8 @@ Public Class SystemManager
     ' Handlers are removed before StationManager shuts down, so no station event is forwarded
     ' during shutdown.
     RemoveHandler DrabeViaCoreService.DBConnectionStateChange, AddressOf mDrabeViaCoreService_DBConnectionStateChange
+    ' No StationManager exists when InitManager failed before creating it.
+    If mStnMgr Is Nothing Then Return
     RemoveHandler mStnMgr.StationChanged, AddressOf mStnMgr_StationChanged
 
     mStnMgr.Shutdown()

@@ -53,4 +53,14 @@ Public Class CoreServiceTests
         CoreFixture.WaitFor(Function() Not bay3().IsOnLine, 90)
         Assert.Equal(ErrorCode.NotAuthorized, stn.SetStationStatus(auth.AuthToken, New StationStatus).ErrCode)
     End Sub
+
+    <Fact>
+    Public Sub SettingsFileKeepsTheDatabasePasswordEncrypted()
+        DrabeVia.Melrefen.Core.App.Configuration.Write()
+        Dim file = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "DrabeVia", "Melrefen", "AppConfig.xml")
+        Assert.DoesNotContain("<SQL_MELLELIO_Password>melrefen<", IO.File.ReadAllText(file))
+        Dim back As New DrabeVia.Melrefen.Core.AppConfig
+        back.Initialize()
+        Assert.Equal("melrefen", back.SQL_MELLELIO_Password)
+    End Sub
 End Class

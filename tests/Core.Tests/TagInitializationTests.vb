@@ -13,7 +13,7 @@ Public Class TagInitializationTests
     End Sub
 
     <Fact>
-    Public Sub NewTagInitRowReachesSubscribedStationUnlessMelrefenIdBlank()
+    Public Sub ConnectedStationGetsTagInitRowsUnlessMelrefenIdBlankAndSendsShippingObservations()
         ' The station client takes its endpoint by name from the config: add one for the test's core.
         CType(ConfigurationManager.GetSection("system.serviceModel/client"), ClientSection).Endpoints.Add(New ChannelEndpointElement With {.Address = New Uri("net.tcp://localhost:8731/DrabeViaCoreService"), .Contract = GetType(ICoreService).FullName, .Name = "InitStation", .Binding = "netTcpBinding", .BindingConfiguration = "tcpNoSecurity"})
         Assert.True(F.Admin.InsertStation(New StationMaster With {.Name = "Init1", .ActivationKey = Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("INIT-1"))}))
@@ -34,11 +34,14 @@ Public Class TagInitializationTests
                     cmd.Parameters.AddWithValue("@ts", Now)
                     cmd.ExecuteNonQuery()
                 Next
+                ' The blank row goes first, so it would arrive first had it been sent.
+                CoreFixture.WaitFor(Function() got.Count > 0, 20)
+                Assert.Equal("M-42", got.Single.MelrefenId)
+                Assert.Equal("New", got.Single.Status2020)
+                ' A shipping observation is sent on the worker's next pass (the idle wait, 15 s).
+                Assert.True(stn.LogObservation_Shipping(New Observation With {.EPCData = "3034257BF400B7800004CB30", .StationName = "Init1", .ObservationTime = Now}))
+                CoreFixture.WaitFor(Function() CInt(New SqlCommand("SELECT COUNT(*) FROM ObservationLog WHERE StationName = 'Init1'", cn).ExecuteScalar()) = 1, 30)
             End Using
-            ' The blank row goes first, so it would arrive first had it been sent.
-            CoreFixture.WaitFor(Function() got.Count > 0, 20)
-            Assert.Equal("M-42", got.Single.MelrefenId)
-            Assert.Equal("New", got.Single.Status2020)
         Finally
             RemoveHandler CoreCallbackHandler.TagInitializationEvent, onInit
             stn.ShutdownWithWait(10000)
