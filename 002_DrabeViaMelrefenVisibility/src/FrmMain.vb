@@ -197,7 +197,7 @@ Public Class FrmMain
 
             Select Case App.Configuration.View_Font_Size
                 Case "lg"
-                    HMIFontSize = 14
+                    HMIFontSize = 20
 
                 Case "sm"
                     HMIFontSize = 18
@@ -307,7 +307,7 @@ Public Class FrmMain
             End If
 
         Catch ex As Exception
-
+            AppLogger.LogMsg(LogLevel.Error, "Visibility.tmrReaderStartupExpire_Tick", ex)
         End Try
     End Sub
 
@@ -1022,11 +1022,14 @@ Public Class FrmMain
 
             mCoreCtrlIsConnected = connected
 
-            ' This handler only ever shows Connected. Red comes from a failed authentication or
-            ' from ShutdownCore.
+            ' Red also comes from a failed authentication or from ShutdownCore.
             If mCoreCtrlIsConnected And mCoreCtrl.IsConnected("mCoreCtrl_ConnectionStatusChanged") Then
                 lblCoreStatus.Text = String.Format(lblCoreStatus.Tag.ToString, "Connected")
                 lblCoreStatus.BackColor = Color.LimeGreen
+                lblCoreStatus.ForeColor = Color.Black
+            ElseIf Not connected Then
+                lblCoreStatus.Text = String.Format(lblCoreStatus.Tag.ToString, "Disconnected")
+                lblCoreStatus.BackColor = Color.Red
                 lblCoreStatus.ForeColor = Color.Black
             End If
 

@@ -136,12 +136,14 @@ Partial Public Class FrmOptions
 
       If _formValidator.IsControlValid(txtRescanResetTimer) = False Then
          BigMessageBox.Show("Zahl zwischen 1 und 24!", "3s Visibility Import Timer", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabGeneral")
          txtRescanResetTimer.Select()
          Return False
       End If
 
       If _formValidator.IsControlValid(txtDupTagReportTimer) = False Then
          BigMessageBox.Show("Zahl zwischen 1 und 24!", "Doppelte Tag Reporting Timer", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
+         tbcPanels.SelectedTab = tbcPanels.TabPages("tabGeneral")
          txtDupTagReportTimer.Select()
          Return False
       End If

@@ -85,8 +85,7 @@ Public Class FrmReport
                     Dim SN As String = Me.txtSN.Text
                     Dim CertYear As String = Me.txtYear.Text
                     ' CUShort throws on empty, non-numeric or out-of-range text (above 65535), and
-                    ' so does the year conversion below. The catch only logs the error, so the
-                    ' user sees an unchanged empty grid.
+                    ' so does the year conversion below. The catch logs the error and shows it.
                     Dim CaDOY As UShort = CUShort(Me.txtDOY.Text)
 
                     Dim Cabinet As New CabinetTrk128(CType(Filter, CabinetTrk128.FilterValues), CType(CabType, CabinetTrk128.Tag_Type), CUShort(CertYear), CaDOY, SN)
@@ -146,6 +145,7 @@ Public Class FrmReport
             End If
         Catch ex As Exception
             AppLogger.LogMsg(CType(1, LogLevel), "[{Visibility}] Error during SN Submission", ex)
+            BigMessageBox.Show(ex.Message, "Visibility Client", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
         End Try
 
         _ThreadBusy2 = False

@@ -546,13 +546,13 @@ Partial Public Class LLRPControl
 
 	Public Sub SetAntennaConfiguration(Config As AntennaConfig)
 		If mAntennaConfig.Contains(Config.AntennaId) Then
-			Dim antennaSettings As AntennaConfig = mAntennaConfig(Config.AntennaId)
+			Dim antennaSettings As AntennaControl = mAntennaConfig(Config.AntennaId)
 			antennaSettings.TxPower_dBm = Config.TxPower_dBm
-			antennaSettings.RxSens_dBm = Config.RxSens_dBm
+			antennaSettings.RxSensitivity_dBm = Config.RxSens_dBm
 			antennaSettings.Enabled = Config.Enabled
 			' Note here that we do not change the antennas active status
 		Else
-			mAntennaConfig.Add(Config.AntennaId, Config)
+			SetAntennaConfiguration(Config.AntennaId, Config.Enabled, Config.TxPower_dBm, Config.RxSens_dBm)
 		End If
 	End Sub
 
@@ -651,6 +651,7 @@ Partial Public Class LLRPControl
 	''' </summary>
 	Public Function DisableReadWithWait(Optional ByVal Timeout_ms As Integer = 1500) As Boolean
 		Dim ret As Boolean = False
+		mReadDisabledEvent.Reset()
 		DisableRead()
 		If (mReadDisabledEvent.WaitOne(Timeout_ms, False)) Then
 			ret = True
@@ -793,6 +794,8 @@ Partial Public Class LLRPControl
 				End If
 				mQuickScan_TagCount = 0
 				If (HandleEnableRead()) Then
+					ChangeState(CtrlState.RunningQuickScan)
+					mQuickScanTimer.Change(mQuickScan_Interval_MS, -1)
 					AppLogger.LogMsg(LogLevel.Debug, "Quick Read Enabled, quick = {0}ms, idle={1}ms", mQuickScan_Interval_MS.ToString, mIdle_Interval_MS.ToString)
 				Else
 					ChangeState(CtrlState.Faulted)
@@ -826,6 +829,8 @@ Partial Public Class LLRPControl
 			Case CtrlEventId.EnableRead
 				AppLogger.LogMsg(LogLevel.Debug, "Processing Enable Read Command")
 				mReadEnabled = True
+				' A full read ends a pending quick scan, so its timer does not disable this read.
+				mQuickScanTimer.Change(-1, -1)
 				If (ev.Data IsNot Nothing) Then
 					Select Case CType(ev.Data, InventoryFilterType)
 						Case InventoryFilterType.None
@@ -853,6 +858,7 @@ Partial Public Class LLRPControl
 				If (HandleDisableRead()) Then
 					mReadEnabled = False
 					ChangeState(CtrlState.Idle)
+					mReadDisabledEvent.Set()
 				Else
 					ChangeState(CtrlState.Faulted)
 				End If
@@ -948,7 +954,10 @@ Partial Public Class LLRPControl
 			RaiseEvent ConnectionStatusChanged(True)
 			' At this point our state is unknown - are we reading or not?
 			If (mReadEnabled) Then
-				If (mCurState = CtrlState.RunningMusterScan) Then
+				' InitDevice deleted every spec, so the spec is added and enabled again.
+				If Not HandleEnableRead() Then
+					ChangeState(CtrlState.Faulted)
+				ElseIf (mCurState = CtrlState.RunningMusterScan) Then
 					ChangeState(CtrlState.RunningMusterScan)
 				ElseIf (mCurState = CtrlState.RunningQuickScan) Then
 					ChangeState(CtrlState.RunningQuickScan)
@@ -1071,8 +1080,6 @@ Partial Public Class LLRPControl
 				End If
 			End If
 		Else
-			msgErrorCB = msgResponse
-
 			If (msgErrorCB IsNot Nothing) Then
 				AppLogger.LogMsg(LogLevel.Warning, "EnableExtensions: Received ERROR_MESSAGE from device; Code={0} ({1}), Description={2}", CUShort(msgErrorCB.LLRPStatus.StatusCode), msgErrorCB.LLRPStatus.StatusCode.ToString, msgErrorCB.LLRPStatus.ErrorDescription)
 			Else

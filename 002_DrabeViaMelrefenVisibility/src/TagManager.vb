@@ -183,11 +183,11 @@ Public Class TagManager
 
     Public Sub MarkTagBad(TagId As String)
         SyncLock m_Tags
-            If m_Tags.Contains(TagId) Then
+            If m_Tags.Contains(TagId) AndAlso CType(m_Tags(TagId), TagData).GoodTag Then
                 CType(m_Tags(TagId), TagData).GoodTag = False
-                ' Each call decrements the count, even for a tag already marked bad. At 0, CUInt
-                ' throws OverflowException.
-                m_ProductionCount = CUInt(m_ProductionCount - 1)
+                ' Only a good tag is taken off the count, once, and never below 0 (a reset may
+                ' have zeroed it since the tag was counted).
+                If m_ProductionCount > 0UI Then m_ProductionCount = CUInt(m_ProductionCount - 1)
             End If
         End SyncLock
     End Sub
@@ -204,6 +204,7 @@ Public Class TagManager
             Timestamp = DateTime.Now
             DuplicateTime = Timestamp
             Status = TagStatus.New
+            GoodTag = True
         End Sub
     End Class
 End Class

@@ -16,6 +16,7 @@ Public Class ReaderTests
 	Private ReadOnly mStates As New ConcurrentQueue(Of LLRPControl.CtrlState)
 	Private mConnected As Boolean?
 	Private mReader As Process
+	Private mPort As Integer
 	Private mCtl As LLRPControl
 
 	Private Shared Function FreePort() As Integer
@@ -35,15 +36,19 @@ Public Class ReaderTests
 
 	' Starts the stand-in and an LLRPControl on it the way FrmMain.StartRFID does.
 	Private Sub Connect(ParamArray tagLines As String())
-		Dim port = FreePort()
+		mPort = FreePort()
 		File.WriteAllLines(mTags, tagLines)
-		Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ReaderStandIn.exe")
-		mReader = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" port={2} id=00000000000000000000BEEF serial=370000000042", exe, mTags, port)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+		RunReader()
+		Start("127.0.0.1:" & mPort)
+		Assert.True(WaitFor(Function() mConnected = True AndAlso mStates.Contains(LLRPControl.CtrlState.Idle)))
+	End Sub
+
+	Private Sub RunReader()
+		Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ReaderStandIn.exe"), lines = mOutput.Count
+		mReader = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" port={2} id=00000000000000000000BEEF serial=370000000042", exe, mTags, mPort)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
 		AddHandler mReader.OutputDataReceived, Sub(s, e) If e.Data IsNot Nothing Then mOutput.Enqueue(e.Data)
 		mReader.BeginOutputReadLine()
-		Assert.True(WaitFor(Function() mOutput.Count > 0))
-		Start("127.0.0.1:" & port)
-		Assert.True(WaitFor(Function() mConnected = True AndAlso mStates.Contains(LLRPControl.CtrlState.Idle)))
+		Assert.True(WaitFor(Function() mOutput.Count > lines))
 	End Sub
 
 	Private Sub Start(address As String)
@@ -108,6 +113,49 @@ Public Class ReaderTests
 		Assert.True(WaitFor(Function() mStates.Contains(LLRPControl.CtrlState.Faulted)))
 		Assert.False(mCtl.IsConnected)
 		Assert.Null(mConnected)
+	End Sub
+
+	<Fact>
+	Public Sub AnAntennaConfigObjectSetsUpItsAntenna()
+		Connect(TagA & " 1 -55")
+		mCtl.SetAntennaConfiguration(New LLRPControl.AntennaConfig(1, 30.0, -80, True))
+		mCtl.EnableRead()
+		Assert.True(WaitFor(Function() mSeen.Count > 0))
+	End Sub
+
+	<Fact>
+	Public Sub DisableReadWithWaitReturnsTrueOnceReadingIsOff()
+		Connect(TagA & " 1 -55")
+		SetAntennas(True, 30.0, -80)
+		mCtl.EnableRead()
+		Assert.True(WaitFor(Function() mStates.Contains(LLRPControl.CtrlState.Running)))
+		Assert.True(mCtl.DisableReadWithWait(5000))
+		Assert.True(mCtl.IsIdle)
+	End Sub
+
+	<Fact>
+	Public Sub AfterTheIdleTimeAQuickScanThatSeesTagsStartsAMusterScan()
+		Connect(TagA & " 1 -55")
+		SetAntennas(True, 30.0, -80)
+		mCtl.IdleInterval = 500
+		mCtl.QuickScanInterval = 1500
+		mCtl.EnableRead()
+		Assert.True(WaitFor(Function() mStates.Contains(LLRPControl.CtrlState.Running)))
+		mCtl.DisableRead()
+		Assert.True(WaitFor(Function() mStates.Contains(LLRPControl.CtrlState.RunningMusterScan)))
+	End Sub
+
+	<Fact>
+	Public Sub ReadingGoesOnWhenTheReaderComesBack()
+		Connect(TagA & " 1 -55")
+		SetAntennas(True, 30.0, -80)
+		mCtl.EnableRead()
+		Assert.True(WaitFor(Function() mSeen.Count > 0))
+		mReader.Kill()
+		Assert.True(WaitFor(Function() mConnected = False))
+		File.WriteAllLines(mTags, {TagB & " 1 -55"})
+		RunReader()
+		Assert.True(WaitFor(Function() mSeen.Any(Function(t) t.EPCTag.GetHexString() = TagB)))
 	End Sub
 
 	Public Sub Dispose() Implements IDisposable.Dispose

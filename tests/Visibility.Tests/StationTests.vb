@@ -106,6 +106,30 @@ Public Class StationTests
     End Sub
 
     <Fact>
+    Public Sub ACoreThatDropsShowsDisconnected()
+        StationFixture.WaitFor(Function() F.Ui(Function() F.Main.lblCoreStatus.Text = "Core: Connected"), 60)
+        Dim core = CType(GetType(FrmMain).GetField("mCoreCtrl", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(F.Main), CoreClientControl)
+        Dim raise = CType(GetType(CoreClientControl).GetField("ConnectionStatusChangedEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(core), CoreClientControl.ConnectionStatusChangedDelegate)
+        raise(core, False)
+        StationFixture.WaitFor(Function() F.Ui(Function() F.Main.lblCoreStatus.Text = "Core: Disconnected" AndAlso F.Main.lblCoreStatus.BackColor = Drawing.Color.Red), 10)
+        raise(core, True)
+        StationFixture.WaitFor(Function() F.Ui(Function() F.Main.lblCoreStatus.Text = "Core: Connected"), 10)
+    End Sub
+
+    <Fact>
+    Public Sub MarkingATagBadTakesItOffTheCountOnce()
+        Dim m As New TagManager(0UI)
+        m.AddTag(Inv)
+        m.AddTag(Lst)
+        m.MarkTagBad(Inv)
+        m.MarkTagBad(Inv)
+        Assert.Equal(1UI, m.ProductionCount)
+        m.ResetProductionCounter()
+        m.MarkTagBad(Lst)
+        Assert.Equal(0UI, m.ProductionCount)
+    End Sub
+
+    <Fact>
     Public Sub ReportBringsALoggedTagsHistoryNewestFirst()
         StationFixture.WaitFor(Function() Logged(Inv) > 1, 90)
         F.Click(F.Main.mnuTags)
