@@ -133,7 +133,7 @@ Public Class AppConfig
             .ConfigurationSection = sectionName,
             .ConfigurationFile = IO.Path.Combine(GlobalFunctions.GetConfigPath, "config.json"),
             .EncryptionKey = "XX_SecretKey",
-            .PropertiesToEncrypt = "CustomerPassword,CustomerUser,Password,User"
+            .PropertiesToEncrypt = "CustomerPassword,CustomerUser,SQL_MELLELIO_Password,SQL_MELLELIO_User"
         }
 
         Return provider

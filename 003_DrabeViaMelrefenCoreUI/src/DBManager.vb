@@ -22,7 +22,7 @@ Public Class DBManager
             Return Result
         Catch ex As Exception
             AppLogger.LogMsg(LogLevel.Error, "Serious error occurred during GetStationInfo()", ex)
-            client.Abort()
+            client?.Abort()
             ' Callers must check for Nothing, which marks a failed call, unlike an empty list
             ' returned by the service.
             Return Nothing
@@ -39,7 +39,7 @@ Public Class DBManager
             bRet = client.UpdateStation(StnInfo)
             client.Abort()
         Catch ex As Exception
-            client.Abort()
+            client?.Abort()
             AppLogger.LogMsg(LogLevel.Error, "Serious error occurred during UpdateStation()", ex)
         End Try
 
@@ -56,7 +56,7 @@ Public Class DBManager
             client.Abort()
         Catch ex As Exception
             AppLogger.LogMsg(LogLevel.Error, "Serious error occurred during InsertStation()", ex)
-            client.Abort()
+            client?.Abort()
         End Try
 
         Return bRet
@@ -72,7 +72,7 @@ Public Class DBManager
             client.Abort()
         Catch ex As Exception
             AppLogger.LogMsg(LogLevel.Error, "Serious error occurred during DeleteStation()", ex)
-            client.Abort()
+            client?.Abort()
         End Try
 
         Return bRet

@@ -16,7 +16,7 @@ Partial Public Class MinToSysTrayMgr
 
     Public Sub New(ByVal Form As Form, Optional ByVal Enabled As Boolean = True)
         Me.New()
-        Install(Form, True)
+        Install(Form, Enabled)
     End Sub
 
 #End Region
@@ -172,6 +172,7 @@ Partial Public Class MinToSysTrayMgr
         If NotifyIcon.Icon Is Nothing Then NotifyIcon.Icon = CurrentForm.Icon
         If String.IsNullOrEmpty(NotifyIcon.Text) Then NotifyIcon.Text = CurrentForm.Text & " (Double-click to restore)"
 
+        m_Enabled = EnabledOnInstall
         NotifyIcon.Visible = EnabledOnInstall
 
         ' Brings the form into line with its current state straight away.
@@ -275,8 +276,9 @@ Partial Public Class MinToSysTrayMgr
     End Sub
 
     Private Sub CurrentForm_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs)
-        ' Only closes by the user are turned into hiding. Shutdown and closes from code go ahead.
-        If sender IsNot CurrentForm OrElse e.CloseReason <> CloseReason.UserClosing OrElse Not m_MinimizeOnClose OrElse CurrentFormIsClosing Then Return
+        ' Only closes by the user are turned into hiding, and only while enabled, as HideForm hides
+        ' nothing otherwise. Shutdown and closes from code go ahead.
+        If sender IsNot CurrentForm OrElse e.CloseReason <> CloseReason.UserClosing OrElse Not m_MinimizeOnClose OrElse CurrentFormIsClosing OrElse Not m_Enabled Then Return
 
         HideForm()
         e.Cancel = True

@@ -63,6 +63,8 @@ Public Class frmAntennaEdit
             Dim config As AntennaMaster = Nothing
 
             If Not _chkList Is Nothing Then _chkList.Clear()
+            ' The station's antennas by number, for the suggested number and the duplicate check.
+            If Not _list Is Nothing Then _list.ForEach(Sub(a) _chkList(a.AntennaID) = a)
 
             If Not Me.AntennaConfig Is Nothing Then
                 'Editing antenna
@@ -70,11 +72,10 @@ Public Class frmAntennaEdit
 
                 nudAntennaID.Value = config.AntennaID
                 lblRFIDAntenna.Text = String.Format(lblRFIDAntenna.Tag.ToString, config.RFIDAntenna.ToString)
-                ' NumericUpDown throws if the stored value lies outside its range (Tx 12 to 32 in
-                ' steps of 0.5, Rx -70 to -15); the outer Catch then logs it and the controls
-                ' after it stay unset.
-                nudTxPower.Value = config.TxPower
-                nudRxSensitivity.Value = config.RxSensitivity
+                ' NumericUpDown throws on a value outside its range (Tx 12 to 32 in steps of 0.5,
+                ' Rx -70 to -15), so a stored value outside it is shown at the nearest limit.
+                nudTxPower.Value = Math.Min(Math.Max(config.TxPower, nudTxPower.Minimum), nudTxPower.Maximum)
+                nudRxSensitivity.Value = Math.Min(Math.Max(config.RxSensitivity, nudRxSensitivity.Minimum), nudRxSensitivity.Maximum)
 
                 Dim localPortalname As String
                 If config IsNot Nothing Then
@@ -189,7 +190,11 @@ Public Class frmAntennaEdit
 
         If _formValidator.AllControlsAreValid() Then
             Try
-                _chkList.ContainsKey(Convert.ToInt32(nudAntennaID.Value))
+                ' A new antenna may not take the number of one the station has already.
+                If Me.AntennaConfig Is Nothing AndAlso _chkList.ContainsKey(Convert.ToInt32(nudAntennaID.Value)) Then
+                    MessageBox.Show(String.Format("A antena {0} já existe nesta estação! Escolha outro número.", nudAntennaID.Value), "Antena em Uso", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Return
+                End If
             Catch ex As Exception
 
             End Try

@@ -149,7 +149,8 @@ Public Class frmEditAntennas
                 Dim strItems() As String = {currentAntenna.AntennaID.ToString(),
                                             currentAntenna.RFIDAntenna.ToString(),
                                             currentAntenna.TxPower.ToString(),
-                                            currentAntenna.RxSensitivity.ToString()
+                                            currentAntenna.RxSensitivity.ToString(),
+                                            currentAntenna.PortalName
                                            }
                 Dim antenna As New ListViewItem(strItems)
                 antenna.Tag = currentAntenna
@@ -262,9 +263,8 @@ Public Class frmEditAntennas
     End Sub
 
     Private Sub lvwAntennas_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lvwAntennas.SelectedIndexChanged
-        If lvwAntennas.SelectedItems.Count > 0 Then
-            UpdateMenuOptions()
-        End If
+        ' A cleared selection disables Edit and Delete again.
+        UpdateMenuOptions()
     End Sub
 #End Region
 

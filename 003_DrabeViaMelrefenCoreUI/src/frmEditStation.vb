@@ -13,6 +13,8 @@ Public Class frmEditStation
 
     ' Regular Expressions.
     Private Const REGEX_STN_NAME As String = "^[A-Za-z][A-Za-z0-9_-]{0,17}$"
+    ' A description is free text on one line, and may be empty.
+    Private Const REGEX_DESCRIPTION As String = "^.*$"
     Private Const REGEX_ACTIVATION_KEY As String = "^[A-Za-z0-9/+]{1,100}$"
     Private Const REGEX_LICENSE_KEY As String = "^[A-Za-z0-9+/=]{1,1250}$"
     ' Properties.
@@ -106,7 +108,7 @@ Public Class frmEditStation
         If Not StnConfig Is Nothing Then stn = StnConfig
 
         Me.mFormValidator.AddCustomRegEx(Me.txtName, stn.Name, REGEX_STN_NAME, True)
-        Me.mFormValidator.AddCustomRegEx(Me.txtDescription, stn.Description, REGEX_STN_NAME, True)
+        Me.mFormValidator.AddCustomRegEx(Me.txtDescription, stn.Description, REGEX_DESCRIPTION, True)
         ' A missing station type is shown as empty text.
         If String.IsNullOrEmpty(stn.StationType) Then
             Me.txtStationType.Text = String.Empty

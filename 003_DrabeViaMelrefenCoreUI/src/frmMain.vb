@@ -111,7 +111,7 @@ Public Class frmMain
         dgvStationStatus.Rows.Clear()
 
         ' Create the system tray manager (off by default)
-        m_SysTrayMgr = New MinToSysTrayMgr(Me, True)
+        m_SysTrayMgr = New MinToSysTrayMgr(Me, False)
 
         ' Restore our window state that we saved away at the last
         ' shutdown, before the program closed, if any...
@@ -330,9 +330,9 @@ Public Class frmMain
     ' or is about to shut down.
     '=====================================================
     Private Sub mCallbackHandler_StationEvent(eventType As StationEventType, stnInfo As StationInfo)
-        ' Every exception is caught and dropped, including any thrown by the grid updates below. A
-        ' failing event leaves its row as it was and logs nothing. If the window handle does not
-        ' exist yet, the exception from BeginInvoke is dropped too.
+        ' Every exception is caught and logged, including any thrown by the grid updates below. A
+        ' failing event leaves its row as it was. If the window handle does not exist yet, the
+        ' exception from BeginInvoke is logged too.
         Try
             ' Check if marshal back to the UI thread is required.
             If InvokeRequired Then
@@ -350,7 +350,7 @@ Public Class frmMain
             Else
                 ' Invokation not required. Call function directly.
                 Select Case eventType
-                    ' Added adds a row without looking for an existing one. StatusChanged changes only
+                    ' Added adds a row unless the station has one already. StatusChanged changes only
                     ' rows already in the grid. ConnectionStatusChanged adds the row or refreshes it. Removed removes
                     ' the row. Modified rewrites the row from stnInfo.StnMaster and leaves it in
                     ' the grid, so only Removed takes a row away.
@@ -371,6 +371,7 @@ Public Class frmMain
             End If
 
         Catch ex As Exception
+            Logger.AppLogger.LogMsg(LogLevel.Error, "Station event {0} failed: {1}", eventType.ToString, ex.Message)
         End Try
     End Sub
 
@@ -443,7 +444,7 @@ Public Class frmMain
                 Logger.AppLogger.Add(New FileLogger(LogLevel.Info))
             End If
 
-            Logger.AppLogger.LogMsgUncond(LogLevel.Debug, "STATION monitor is starting up (v{0})...",
+            Logger.AppLogger.LogMsgUncond(LogLevel.Debug, "STATION monitor {0} is starting up (v{1}, {2})...",
                                           My.Application.Info.Title,
                                           My.Application.Info.Version,
                                           IIf(IsInDesignMode, "! DESIGN MODE !", "RUNTIME")
@@ -804,7 +805,8 @@ Public Class frmMain
 
         ' Update everything including the row...
         Station_ManualUpdate(myrow, stnInfo)
-        dgvStationStatus.Rows.Add(myrow)
+        ' An event for the same station handled during Station_ManualUpdate may have added its row.
+        If inGrid_GetRowByName(stnInfo.UniqueID) Is Nothing Then dgvStationStatus.Rows.Add(myrow)
 
         ' Update the view
         UpdateStationOrder()
@@ -914,7 +916,7 @@ Public Class frmMain
         ' Uptime is computed from LoggedOn even for an offline station. tmrUpTime blanks it for
         ' offline stations within its next 3000 ms tick.
         myrow.Cells(5).Value = FormatTimeElapsed(stnInfo.LoggedOn, Date.Now)
-        Logger.AppLogger.LogMsgUncond(LogLevel.Debug, "updated servicestatus for {0}: {1}", stnInfo.Name, stnInfo.StnStatus.UpTime.TotalMinutes.ToString)
+        Logger.AppLogger.LogMsgUncond(LogLevel.Debug, "updated servicestatus for {0}: {1}", stnInfo.Name, stnInfo.StnStatus?.UpTime.TotalMinutes.ToString)
 
         If stnInfo.IsOnLine Then
             NewInLineCell(myrow.Cells(4), "Connected", Color.Black, Color.LimeGreen)
@@ -925,7 +927,8 @@ Public Class frmMain
         Me.ResumeLayout()
         ' DoEvents lets queued BeginInvoke calls and timer ticks run here, before the caller
         ' returns. Coming from StnMstr_Created, that happens before the new row has been added to
-        ' the grid, so an event for the same station can be handled in the meantime.
+        ' the grid, so an event for the same station can be handled in the meantime; StnMstr_Created
+        ' then adds no second row.
         Application.DoEvents()
 
     End Sub

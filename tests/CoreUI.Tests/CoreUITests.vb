@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 Imports DrabeVia.Melrefen.CoreUI
+Imports RenleTro.Melrefen.Core
 Imports Xunit
 Imports CoreUI.Tests.CoreUIFixture
 
@@ -31,6 +32,16 @@ Public Class CoreUITests
         Assert.Equal("Melrefen is Active", Ui(Function() m.tsslGalaxyTrackDBStatus.Text))
         Dim online = F.Admin.GetAllStations.Single(Function(s) s.Name = "S1").IsOnLine
         Assert.Equal(If(online, "Connected", "Disconnected"), Row(m, "S1").Cells(4).Value)
+        ' Two events queued for a station without a row give it one row; a station sent without a status is listed.
+        Dim h As New RenleTro.Melrefen.Core.CoreUICallbackHandler, s7 As New StationInfo(New StationMaster With {.Name = "S7"}, New StationStatus)
+        Ui(Sub()
+                  m.BeginInvoke(Sub() h.StationChanged(StationEventType.ConnectionStatusChanged, s7))
+                  m.BeginInvoke(Sub() h.StationChanged(StationEventType.ConnectionStatusChanged, s7))
+              End Sub)
+        h.StationChanged(StationEventType.ConnectionStatusChanged, New StationInfo(New StationMaster With {.Name = "S8"}, Nothing))
+        WaitFor(Function() Row(m, "S8") IsNot Nothing, 10)
+        Threading.Thread.Sleep(1000)
+        Assert.Equal(1, Ui(Function() m.dgvStationStatus.Rows.Cast(Of DataGridViewRow).Count(Function(r) CStr(r.Cells(0).Value) = "S7")))
         F.ServiceRuns(False)
         WaitFor(Function() Ui(Function() m.tsslCoreServiceStatus.Text = "Core App Service is Inactive" AndAlso m.dgvStationStatus.Rows.Count = 0), 30)
         F.ServiceRuns(True)
@@ -90,12 +101,12 @@ Public Class CoreUITests
         Later(Sub() d.btnEdit.PerformClick())
         Dim ed = Dialog(Of frmEditStation)()
         Ui(Sub()
-                   ed.txtDescription.Text = "Gate_B"
+                   ed.txtDescription.Text = "Gate B"
                    ed.btnOK.PerformClick()
                End Sub)
         WaitFor(Function() ed.IsDisposed, 10)
         Assert.Equal("127.0.0.1", Ui(Function() d.lvwStations.SelectedItems(0).SubItems(2).Text))
-        Assert.Equal("Gate_B", F.Admin.GetStationList.Single(Function(s) s.Name = "S1").Description)
+        Assert.Equal("Gate B", F.Admin.GetStationList.Single(Function(s) s.Name = "S1").Description)
 
         Pick(d.lvwStations, "T2")
         Later(Sub() d.btnDelete.PerformClick())
@@ -108,6 +119,12 @@ Public Class CoreUITests
         Ui(Sub() d.btnClose.PerformClick())
         Assert.Equal("T1,S1", App.Configuration.StationViewOrder)
         Close(m)
+        ' With no such endpoint the calls report failure instead of throwing.
+        Dim endpoint = App.Configuration.CoreEndpointName
+        App.Configuration.CoreEndpointName = "none"
+        Assert.Null(DBManager.GetStationList)
+        Assert.False(DBManager.UpdateStation(New StationMaster) OrElse DBManager.AddStation(New StationMaster, 0) OrElse DBManager.DeleteStation("T1"))
+        App.Configuration.CoreEndpointName = endpoint
     End Sub
 
     <Fact>
@@ -130,14 +147,17 @@ Public Class CoreUITests
             Assert.Equal(3, antenna().AntennaID)
             Assert.Equal(power, antenna().TxPower)
         Next
-        ' New with antenna 3's ID adds nothing; with a free ID it adds that antenna.
+        ' New with antenna 3's ID is refused with a warning; with a free ID it adds that antenna.
         For Each id In {3, 4}
             Later(Sub() d.btnNew.PerformClick())
             Dim e = Dialog(Of frmAntennaEdit)()
-            Ui(Sub()
-                      e.nudAntennaID.Value = id
-                      e.btnOK.PerformClick()
-                  End Sub)
+            Ui(Sub() e.nudAntennaID.Value = id)
+            Later(Sub() e.btnOK.PerformClick())
+            If id = 3 Then
+                Dim box = Dialog(Of Form)("Antena em Uso")
+                Ui(Sub() box.Controls.OfType(Of Button).First.PerformClick())
+                Ui(Sub() e.btnCancel.PerformClick())
+            End If
             WaitFor(Function() e.IsDisposed, 10)
         Next
         Assert.Equal({"3", "4"}, Ui(Function() d.lvwAntennas.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray))
@@ -147,6 +167,16 @@ Public Class CoreUITests
         AnswerYes("Delete Antenna?")
         WaitFor(Function() Ui(Function() d.lvwAntennas.Items.Count = 1), 10)
         Assert.Equal(25D, antenna().TxPower)
+        ' An antenna stored with a power above the editor's range keeps its portal and stays enabled.
+        F.Sql("UPDATE AntennaMaster SET TxPower = @p0, PortalName = @p1 WHERE StationName = @p2", 40, "1DIR", "S1")
+        Ui(Sub() d.cboStations.SelectedIndex = -1)
+        Ui(Sub() d.cboStations.SelectedItem = "S1")
+        Pick(d.lvwAntennas, "3")
+        Later(Sub() d.btnEdit.PerformClick())
+        Dim ed = Dialog(Of frmAntennaEdit)()
+        Ui(Sub() ed.btnOK.PerformClick())
+        WaitFor(Function() ed.IsDisposed, 10)
+        Assert.True(antenna().Enabled AndAlso antenna().PortalName = "1DIR" AndAlso antenna().TxPower = 32)
         Ui(Sub() d.btnClose.PerformClick())
         Close(m)
     End Sub
@@ -171,9 +201,26 @@ Public Class CoreUITests
         Dim b As New Rectangle(40, 50, 700, 380)
         Ui(Sub() m.Bounds = b)
         Close(m)
+        ' The host database login is stored encrypted and read back as it was.
+        Assert.DoesNotContain(">melrefen<", File.ReadAllText(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "DrabeVia", "Melrefen", "config.json")))
+        Dim c As New AppConfig
+        c.Initialize()
+        Assert.Equal({"melrefen", "melrefen"}, {c.SQL_MELLELIO_User, c.SQL_MELLELIO_Password})
         m = Open()
         Assert.Equal(b, Ui(Function() m.Bounds))
         Assert.True(Ui(Function() m.TopMost AndAlso m.chkMinimizeToSysTray.Checked))
+        ' A manager made enabled sends its form to the tray; a disabled one lets its form close.
+        Dim f = Ui(Function() New Form), g = Ui(Function() New Form)
+        Ui(Sub()
+                  f.Show()
+                  Call New MinToSysTrayMgr(f).HideForm()
+                  g.Show()
+                  Dim gm As New MinToSysTrayMgr(g, False) With {.MinimizeOnClose = True}
+                  g.Close()
+              End Sub)
+        Assert.False(Ui(Function() f.Visible))
+        Assert.True(Ui(Function() g.IsDisposed))
+        Ui(Sub() f.Dispose())
         Ui(Sub()
                   m.chkKeepWindowOnTop.Checked = False
                   m.chkMinimizeToSysTray.Checked = False
