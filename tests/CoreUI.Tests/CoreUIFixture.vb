@@ -28,6 +28,9 @@ Public Class CoreUIFixture
     End Sub
 
     Private Sub Start()
+        ' The core and the window share this process's thread pool here, and under Mono each open duplex channel
+        ' holds a pool thread; Mono adds threads slowly, so a call could wait past a test's timeout.
+        ThreadPool.SetMinThreads(64, 64)
         mSvc.StartSql()
         mSvc.Go()
         App.Configuration.ServiceNameHost = "CoreUITests" & Process.GetCurrentProcess.Id
