@@ -12,7 +12,7 @@ Public Class CoreCallbackHandler
     ''' subscriber stays referenced until it removes its handler.
     ''' </summary>
     Public Shared Event RFIDTagReadEvent As RFIDTagReadDelegate
-    Public Shared Event TagInitializationEvent As TagInializationDelegate
+    Public Shared Event TagInitializationEvent As TagInitializationDelegate
 
 
     Public Sub New()

@@ -18,7 +18,7 @@ Public Class TagInitializationTests
         CType(ConfigurationManager.GetSection("system.serviceModel/client"), ClientSection).Endpoints.Add(New ChannelEndpointElement With {.Address = New Uri("net.tcp://localhost:8731/DrabeViaCoreService"), .Contract = GetType(ICoreService).FullName, .Name = "InitStation", .Binding = "netTcpBinding", .BindingConfiguration = "tcpNoSecurity"})
         Assert.True(F.Admin.InsertStation(New StationMaster With {.Name = "Init1", .ActivationKey = Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("INIT-1"))}))
         Dim got As New Concurrent.ConcurrentQueue(Of TagInit2020), connected = False
-        Dim onInit As TagInializationDelegate = Sub(ti) got.Enqueue(ti)
+        Dim onInit As TagInitializationDelegate = Sub(ti) got.Enqueue(ti)
         AddHandler CoreCallbackHandler.TagInitializationEvent, onInit
         Dim stn As New CoreClientControl("InitStation", Nothing, "INIT-1")
         AddHandler stn.ConnectionStatusChanged, Sub(s, c) connected = c
