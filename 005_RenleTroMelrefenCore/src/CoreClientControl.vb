@@ -246,7 +246,7 @@ Public Class CoreClientControl
                     reply = Me._curClient.GetObservationByEPC(Me._authToken, EPC)
                     ' On NotAuthorized the station logs on again once and retries once with
                     ' the new token.
-                    If reply.ErrCode = ErrorCode.NotAuthorized AndAlso Me.VenturerClientLogon Then
+                    If reply.ErrCode = ErrorCode.NotAuthorized AndAlso Me.ClientLogon Then
                         reply = Me._curClient.GetObservationByEPC(Me._authToken, EPC)
                     End If
                 End SyncLock
@@ -399,7 +399,7 @@ Public Class CoreClientControl
                             If Me._curClient IsNot Nothing Then
                                 SyncLock Me._curClient
 
-                                    Me.VenturerClientLogon()
+                                    Me.ClientLogon()
 
                                 End SyncLock
 
@@ -625,7 +625,7 @@ Public Class CoreClientControl
             If Me.IsConnected("SendObs") Then
                 SyncLock Me._curClient
                     rspMsg = Me._curClient.LogObservation(Me._authToken, Obs)
-                    If rspMsg.ErrCode = ErrorCode.NotAuthorized AndAlso Me.VenturerClientLogon Then
+                    If rspMsg.ErrCode = ErrorCode.NotAuthorized AndAlso Me.ClientLogon Then
                         rspMsg = Me._curClient.LogObservation(Me._authToken, Obs)
                     End If
                 End SyncLock
@@ -710,14 +710,14 @@ Public Class CoreClientControl
     ''' response. AuthenticationChanged is raised only when the error code differs from the
     ''' previous one.
     ''' </summary>
-    Private Function VenturerClientLogon() As Boolean
+    Private Function ClientLogon() As Boolean
         Dim ret As Boolean = False
 
         Try
             Dim lastErr As ErrorCode = If(Me._authResponse Is Nothing, ErrorCode.Unknown, Me._authResponse.ErrCode)
             SyncLock Me._authLock
                 AppLogger.LogMsg(LogLevel.Debug, _
-                                "Core Client => Calling VenturerClientLogon, {0}, {1}", _
+                                "Core Client => Calling ClientLogon, {0}, {1}", _
                                 Me._curClient.Endpoint.Address.ToString, Me._serialNoEncoded)
                 Me._authResponse = Me._curClient.AuthenticateStation(Me._serialNoEncoded)
                 ret = Not Me._authResponse.IsError()
@@ -748,7 +748,7 @@ Public Class CoreClientControl
         Try
             If Me.IsAuthenticated AndAlso _
                     Me._curClient.SetStationStatus(Me._authToken, Me._stationStatus).ErrCode = ErrorCode.NotAuthorized AndAlso _
-                    Me.VenturerClientLogon Then
+                    Me.ClientLogon Then
                 Me._curClient.SetStationStatus(Me._authToken, Me._stationStatus)
             End If
 
