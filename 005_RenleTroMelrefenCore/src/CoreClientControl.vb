@@ -329,7 +329,7 @@ Public Class CoreClientControl
         Dim curAuthTimeOut As Integer = _authFailToConnTmoutMs
 
         ' Number of observations handled in the current pass
-        Dim froppers As Integer
+        Dim obsHandled As Integer
 
         swConnecTime = New Stopwatch()
         ' Connect on the first pass, then start the timer
@@ -339,7 +339,7 @@ Public Class CoreClientControl
         Do
 
             Try
-                froppers = 0
+                obsHandled = 0
 
                 ' Wait for shutdown first. Just to see if we should stop right now. We give it 10ms
                 ' to see if it's being set.
@@ -485,14 +485,14 @@ Public Class CoreClientControl
                             Dim storeID As Integer = 0
                             Dim storeObs As Observation = Nothing
                             Dim reply As CoreResponse = Nothing
-                            ' froppers is not reset between this loop and the stored shipping
+                            ' obsHandled is not reset between this loop and the stored shipping
                             ' loop below, so both loops together handle at most 26 items per
                             ' pass. A rejected observation is not deleted and stays in the
                             ' store.
                             Do While Not Me._obsStore.IsEmpty() AndAlso _
-                                    froppers <= 25
+                                    obsHandled <= 25
 
-                                froppers += 1
+                                obsHandled += 1
 
                                 ' Send the next stored observation and remove it once accepted.
                                 If Me._obsStore.PeekNext(storeID, storeObs) Then
@@ -515,9 +515,9 @@ Public Class CoreClientControl
                             Dim shipObs As Observation = Nothing
                             Dim shipReply As CoreResponse = Nothing
                             Do While Not Me._obsStore.IsShippingEmpty() AndAlso _
-                                    froppers <= 25
+                                    obsHandled <= 25
 
-                                froppers += 1
+                                obsHandled += 1
 
                                 If Me._obsStore.PeekNextShipping(shipID, shipObs) AndAlso _
                                         Me.SendObs(shipObs, shipReply) AndAlso shipReply IsNot Nothing AndAlso Not shipReply.IsError Then
@@ -529,14 +529,14 @@ Public Class CoreClientControl
                         ' With the store empty, send the queue straight to the service.
                         If Me._obsStore.IsEmpty() Then
 
-                            froppers = 0
-                            ' froppers is reset here, so up to 26 more sends happen in this
+                            obsHandled = 0
+                            ' obsHandled is reset here, so up to 26 more sends happen in this
                             ' pass. A rejected head item is not dequeued, so the same item is
                             ' sent again on the next turn.
                             Do While Not Me._obsQue.IsEmpty AndAlso _
-                                    froppers <= 25
+                                    obsHandled <= 25
 
-                                froppers += 1
+                                obsHandled += 1
 
                                 Dim reply As CoreResponse = Nothing
                                 Me.SendObs(Me._obsQue.Peek, reply)
@@ -549,12 +549,12 @@ Public Class CoreClientControl
                         ' Shipping observations
                         If Me._obsStore.IsShippingEmpty() Then
 
-                            froppers = 0
+                            obsHandled = 0
                             Do While Not Me._obsQueShipping.IsEmpty AndAlso _
-                                    froppers <= 25
+                                    obsHandled <= 25
 
                                 AppLogger.LogMsg(LogLevel.Debug, "UnitTracking => enter sink shipping loop")
-                                froppers += 1
+                                obsHandled += 1
 
                                 Dim reply As CoreResponse = Nothing
                                 Me.SendObs(Me._obsQueShipping.Peek, reply)
