@@ -324,17 +324,17 @@ Public Class CoreClientControl
 
         Dim keepGoing As Boolean = False
         Dim lastSubscribed As Boolean = False
-        Dim swConnecTime As Stopwatch
+        Dim swConnectTime As Stopwatch
         ' This starts at 5 s and becomes the 15 s idle wait after the first connected pass.
         Dim curAuthTimeOut As Integer = _authFailToConnTmoutMs
 
         ' Number of observations handled in the current pass
         Dim obsHandled As Integer
 
-        swConnecTime = New Stopwatch()
+        swConnectTime = New Stopwatch()
         ' Connect on the first pass, then start the timer
         Me._timeOut = 1
-        swConnecTime.Start()
+        swConnectTime.Start()
         AppLogger.LogMsg(LogLevel.Debug, "Core Client => Entering main loop")
         Do
 
@@ -366,7 +366,7 @@ Public Class CoreClientControl
                         ' We forget about the client at this point
                         Me._curClient = Nothing
                         Me._curClient = New CoreClient(Me._context, Me._endpointName)
-                        swConnecTime = Stopwatch.StartNew()
+                        swConnectTime = Stopwatch.StartNew()
                     End If
 
                     '(b) See if we are connected. 
@@ -376,23 +376,23 @@ Public Class CoreClientControl
                         ' Make sure we restart the connection timer if we just lost connectivity (so
                         ' we do not immediately time out)
                         If lastSubscribed Then
-                            swConnecTime = Stopwatch.StartNew()
+                            swConnectTime = Stopwatch.StartNew()
                             RaiseEvent ConnectionStatusChanged(Me, False)
                             lastSubscribed = False
                         End If
 
                         AppLogger.LogMsg(LogLevel.Debug, "Core Client => lastSubscribed: {0} - swConnectTime: {1}", _
-                            lastSubscribed.ToString(), swConnecTime.ElapsedMilliseconds.ToString())
+                            lastSubscribed.ToString(), swConnectTime.ElapsedMilliseconds.ToString())
 
                         ' _timeOut is the wait before the next logon attempt. It is 5 s after
                         ' a database or server fault, 60 s after NotAuthorized and 24 minutes
                         ' after InvalidActivationKey. InvalidStationNumber keeps the previous
                         ' value.
-                        If swConnecTime.ElapsedMilliseconds > Me._timeOut Then
+                        If swConnectTime.ElapsedMilliseconds > Me._timeOut Then
                             ' Every outcome below restarts the stopwatch except a successful
                             ' subscribe. In that case it is restarted when connectivity is
                             ' next lost.
-                            swConnecTime.Reset()
+                            swConnectTime.Reset()
 
                             AppLogger.LogMsg(LogLevel.Debug, "Core Client => swConnectTime > max connect time")
                             ' Log on again with the existing client, or ask for a new one
@@ -408,7 +408,7 @@ Public Class CoreClientControl
                             End If
                             If Me._authResponse Is Nothing Then
                                 AppLogger.LogMsg(LogLevel.Debug, "Core Client => we have not authenticated")
-                                swConnecTime = Stopwatch.StartNew()
+                                swConnectTime = Stopwatch.StartNew()
                             Else
                                 AppLogger.LogMsg(LogLevel.Debug, "Core Client => we have authenticated", _
                                     Me._authResponse.ErrMsg)
@@ -430,7 +430,7 @@ Public Class CoreClientControl
                                         Case ErrorCode.InvalidStationNumber
                                     End Select
 
-                                    swConnecTime = Stopwatch.StartNew()
+                                    swConnectTime = Stopwatch.StartNew()
 
                                 Else
 
@@ -438,7 +438,7 @@ Public Class CoreClientControl
                                     ' A failed subscribe drops the client, so the next expiry
                                     ' requests a restart.
                                     If Not Me.SubscribeCallbacks() Then
-                                        swConnecTime = Stopwatch.StartNew()
+                                        swConnectTime = Stopwatch.StartNew()
                                         AppLogger.LogMsg(LogLevel.Debug, "Core Client => Subscribe failed")
                                     Else
 
