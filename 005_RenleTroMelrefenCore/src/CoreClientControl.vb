@@ -348,10 +348,10 @@ Public Class CoreClientControl
                     ' Write the rest of the observations to the store.
                     keepGoing = True
                     If Not Me._obsQue.IsEmpty() Then
-                        Me.WriteQnToStore(Me._obsQue.Count)
+                        Me.WriteQueueToStore(Me._obsQue.Count)
                     End If
                     If Not Me._obsQueShipping.IsEmpty() Then
-                        Me.WriteQSpngToStore(Me._obsQueShipping.Count)
+                        Me.WriteShippingQueueToStore(Me._obsQueShipping.Count)
                     End If
                 Else
 
@@ -458,13 +458,13 @@ Public Class CoreClientControl
                         ' Stash observations away until we can do something with them in the next pass
                         If Not Me._obsQue.IsEmpty() Then
                             AppLogger.LogMsg(LogLevel.Debug, "Core Client => write queue to store")
-                            Me.WriteQnToStore(25)
+                            Me.WriteQueueToStore(25)
                         End If
 
                         ' Shipping que needs to be written to store
                         If Not Me._obsQueShipping.IsEmpty() Then
                             AppLogger.LogMsg(LogLevel.Debug, "Core Client => write shipping queue to store")
-                            Me.WriteQSpngToStore(25)
+                            Me.WriteShippingQueueToStore(25)
                         End If
 
                     Else
@@ -480,7 +480,7 @@ Public Class CoreClientControl
 
                             ' The queue is moved behind the stored observations first, which
                             ' keeps sightings in arrival order.
-                            Me.WriteQnToStore(25)
+                            Me.WriteQueueToStore(25)
 
                             Dim storeID As Integer = 0
                             Dim storeObs As Observation = Nothing
@@ -509,7 +509,7 @@ Public Class CoreClientControl
 
                             AppLogger.LogMsg(LogLevel.Debug, "Core Client => save off observation queue")
 
-                            Me.WriteQSpngToStore(25)
+                            Me.WriteShippingQueueToStore(25)
 
                             Dim shipID As Integer = 0
                             Dim shipObs As Observation = Nothing
@@ -591,7 +591,7 @@ Public Class CoreClientControl
     ''' Moves up to upperBound + 1 items and returns how many were moved. On shutdown the queue
     ''' Count is passed as the bound, which empties the queue.
     ''' </summary>
-    Private Function WriteQnToStore(ByVal upperBound As Integer) As Integer
+    Private Function WriteQueueToStore(ByVal upperBound As Integer) As Integer
         Dim i As Integer = 0
 
         Do While Not Me._obsQue.IsEmpty AndAlso _
@@ -602,7 +602,7 @@ Public Class CoreClientControl
         Return (i)
     End Function
 
-    Private Function WriteQSpngToStore(ByVal upperBound As Integer) As Integer
+    Private Function WriteShippingQueueToStore(ByVal upperBound As Integer) As Integer
         Dim i As Integer = 0
 
         Do While Not Me._obsQueShipping.IsEmpty AndAlso _
