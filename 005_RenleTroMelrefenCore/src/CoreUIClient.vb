@@ -159,7 +159,7 @@ Public Class CoreUIClientControl
     'This stuff is used for the duplex channel
     Dim _CallbackInstance As InstanceContext
     Dim _uriBaseAddresses As Uri
-    Dim _CrwCliSResp As CoreUIClient
+    Dim _Client As CoreUIClient
 
     Dim _ConnectedTo As String
     Dim _ReaderCfg As StationMaster
@@ -183,7 +183,7 @@ Public Class CoreUIClientControl
     ''' </summary>
     Public ReadOnly Property IsConnected As Boolean
         Get
-            Return (_CrwCliSResp IsNot Nothing AndAlso _CrwCliSResp.State = ServiceModel.CommunicationState.Opened)
+            Return (_Client IsNot Nothing AndAlso _Client.State = ServiceModel.CommunicationState.Opened)
         End Get
     End Property
 
@@ -197,7 +197,7 @@ Public Class CoreUIClientControl
         _DisconnectEvent = New System.Threading.ManualResetEvent(False)
         _ForceReconnectEvent = New System.Threading.ManualResetEvent(False)
         _CallbackInstance = New InstanceContext(New CoreUICallbackHandler())
-        _CrwCliSResp = New CoreUIClient(_CallbackInstance, Name4Configuration)
+        _Client = New CoreUIClient(_CallbackInstance, Name4Configuration)
     End Sub
 
     Protected Sub Connect()
@@ -210,7 +210,7 @@ Public Class CoreUIClientControl
     Public Function GetAllStations() As System.Collections.Generic.List(Of StationInfo)
         Try
             If IsConnected Then
-                Return _CrwCliSResp.GetAllStations
+                Return _Client.GetAllStations
             End If
         Catch ex As Exception
         End Try
@@ -223,7 +223,7 @@ Public Class CoreUIClientControl
     Public Sub UpdateStationList()
         Try
             If IsConnected Then
-                _CrwCliSResp.UpdateStationList()
+                _Client.UpdateStationList()
             End If
         Catch ex As Exception
         End Try
@@ -236,7 +236,7 @@ Public Class CoreUIClientControl
     Public Function GetServiceStatuses() As System.Collections.Generic.List(Of ServiceStatus)
         Try
             If IsConnected Then
-                Return _CrwCliSResp.GetServiceStatuses()
+                Return _Client.GetServiceStatuses()
             End If
         Catch ex As Exception
         End Try
@@ -290,7 +290,7 @@ Public Class CoreUIClientControl
                     RaiseEvent ConnectionStatusChanged(Me, False)
 
                     'Recreate the client before reconnecting
-                    _CrwCliSResp = New CoreUIClient(_CallbackInstance, Name4Configuration)
+                    _Client = New CoreUIClient(_CallbackInstance, Name4Configuration)
 
                     'Reset the reconnect timer
                     Timer = Stopwatch.StartNew
@@ -335,7 +335,7 @@ Public Class CoreUIClientControl
                     ' rechecks IsConnected, which lets a dropped channel be noticed.
                     Case System.Threading.WaitHandle.WaitTimeout
                         If IsConnected Then
-                            _CrwCliSResp.GetVersion()
+                            _Client.GetVersion()
                         End If
                 End Select
             Catch ex As Exception
@@ -358,7 +358,7 @@ HaveExited:
     Private Function Connect2Core() As Boolean
         Try
 
-            _CrwCliSResp.Subscribe()
+            _Client.Subscribe()
 
             Return True
         Catch ex As Exception
@@ -375,27 +375,27 @@ HaveExited:
     ''' </summary>
     Private Sub Disconnect()
         Try
-            If _CrwCliSResp IsNot Nothing Then
-                If _CrwCliSResp.State <> ServiceModel.CommunicationState.Faulted Then
+            If _Client IsNot Nothing Then
+                If _Client.State <> ServiceModel.CommunicationState.Faulted Then
                     'If we are online, unsubscribe before closing the connection
                     If IsConnected = True Then
-                        _CrwCliSResp.Unsubscribe()
+                        _Client.Unsubscribe()
                     End If
 
-                    _CrwCliSResp.Close()
+                    _Client.Close()
                 Else
-                    _CrwCliSResp.Abort()
+                    _Client.Abort()
                 End If
 
             End If
         Catch
             'If there is an error, abort the connection (Mono's Abort may connect again and throw)
             Try
-                _CrwCliSResp.Abort()
+                _Client.Abort()
             Catch
             End Try
         Finally
-            _CrwCliSResp = Nothing
+            _Client = Nothing
         End Try
 
         'Signal the thread loop to recreate the client
