@@ -284,8 +284,7 @@ Public Class CoreClientControl
     ''' This sends at once, bypassing the queue and the store; it fails when not connected.
     ''' </summary>
     Public Function LogDeactivate(ByVal obs As Observation, ByRef reply As CoreResponse) As Boolean
-        Dim ret As Boolean = Me.SendObs(obs, reply)
-        Return ret
+        Return Me.SendObs(obs, reply)
     End Function
 
     ''' <summary>

@@ -66,8 +66,7 @@ Partial Public Class RFIDTagReadInfo
     <XmlIgnore> Public ReadOnly Property SGTIN96Tag As SGTIN96
         Get
             ' Nothing when no tag was parsed or the tag is another EPC scheme.
-            Dim sgtin96Result As SGTIN96 = TryCast(TagId, SGTIN96)
-            Return sgtin96Result
+            Return TryCast(TagId, SGTIN96)
         End Get
     End Property
 
