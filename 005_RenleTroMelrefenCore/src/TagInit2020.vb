@@ -71,7 +71,7 @@ Public Class TagInit2020 : Inherits CoreMessage
     Public Sub New(ErrCode As ErrorCode, ErrMsg As String)
         MyBase.New(ErrCode, ErrMsg)
     End Sub
-    Public Sub New(RecId As Long, MelrefenId As String, StationId As String, Status2020 As String, StatusCabTrk As String, TimeStampe As DateTime)
+    Public Sub New(RecId As Long, MelrefenId As String, StationId As String, Status2020 As String, StatusCabTrk As String, TimeStamp As DateTime)
         MyBase.New()
         ' CULng checks the range, so a negative RecId throws OverflowException here rather than
         ' wrapping.
@@ -80,7 +80,7 @@ Public Class TagInit2020 : Inherits CoreMessage
         Me.StationId = StationId
         Me.Status2020 = Status2020
         Me.StatusCabTrk = StatusCabTrk
-        Me.TimeStamp = TimeStampe
+        Me.TimeStamp = TimeStamp
     End Sub
     Public Overrides Function ToString() As String
         ' Values are joined without quoting, so a comma inside any string adds a column, and a
