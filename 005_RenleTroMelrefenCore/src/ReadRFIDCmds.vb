@@ -316,7 +316,7 @@ Public Class RFIDTagReadInfoResponse : Inherits CoreMessage
     ''' <summary>
     ''' Returns 0 when the list was never created, the same as for an empty list.
     ''' </summary>
-    Public Function NumberOfEmployees() As Integer
+    Public Function NumberOfTagReads() As Integer
         If (RFIDTagReadInfoList Is Nothing) Then Return 0
         Return RFIDTagReadInfoList.Count
     End Function
