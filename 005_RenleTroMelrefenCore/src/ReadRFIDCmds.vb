@@ -71,7 +71,7 @@ Partial Public Class RFIDTagReadInfo
     End Property
 
     'Note: EPCGlobal Library does not support XML Serialization, needs to be serialized as a string
-    'The XML format used is "TagId" & EPCEnodingFactory.ToString()
+    'The XML format used is "TagId" & EPCEncodingFactory.ToString()
     <XmlElement("TagId")>
     Protected Property XmlTagId As String
         Get
