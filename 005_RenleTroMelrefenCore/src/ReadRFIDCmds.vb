@@ -99,7 +99,6 @@ Partial Public Class RFIDTagReadInfo
 
     <XmlIgnore> Public ReadOnly Property GTINVal As ULong
         Get
-            Dim Tag = SGTIN96Tag
             Return 0
         End Get
     End Property
