@@ -64,7 +64,7 @@ Public Class FrmMain
 
         ' The factory is registered before StartRFID, so it is in place before any tag is
         ' converted.
-        TagStructure.CabineTrk128Factory.Register()
+        TagStructure.CabinetTrk128Factory.Register()
 
 
         ' Open log file

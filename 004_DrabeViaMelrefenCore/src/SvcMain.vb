@@ -40,7 +40,7 @@ Public Class SvcMain
       AppLogger.LogMsgUncond(LogLevel.eOpInfo, "{0} version {1} started", My.Application.Info.Title, My.Application.Info.Version.ToString)
 
       ' Register the new 128-bit ISO compliant UNS scheme
-      Melrefen.TagStructure.CabineTrk128Factory.Register()
+      Melrefen.TagStructure.CabinetTrk128Factory.Register()
 
       ' Create the Uri based Service Host
       mCoreHost = New ServiceHost(GetType(DrabeViaCoreService))

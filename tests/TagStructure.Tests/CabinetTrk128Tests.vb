@@ -8,7 +8,7 @@ Public Class CabinetTrk128Tests
     Private ReadOnly Words As UShort() = {&H0US, &H2006US, &H2D00US, &H4142US, &H123US, &H4567US, &H89ABUS, &HCDEFUS}
 
     Public Sub New()
-        CabineTrk128Factory.Register()
+        CabinetTrk128Factory.Register()
     End Sub
 
     Private Shared Sub AssertFields(tag As CabinetTrk128)

@@ -6,7 +6,7 @@ Imports RenleTro.RFID.EPCglobal.TDS
 ''' factory methods for CAB-DV User Memory.
 ''' </summary>
 <CLSCompliant(False)>
-Public Class CabineTrk128Factory
+Public Class CabinetTrk128Factory
     Inherits NonEPCTagSubFactory
 
 #Region "Class Data"
@@ -14,7 +14,7 @@ Public Class CabineTrk128Factory
     ''' <summary>
     ''' Singleton instance.
     ''' </summary>
-    Protected Shared mInstance As CabineTrk128Factory = New CabineTrk128Factory()
+    Protected Shared mInstance As CabinetTrk128Factory = New CabinetTrk128Factory()
 
 #End Region
 
@@ -34,7 +34,7 @@ Public Class CabineTrk128Factory
     ''' Get the singleton instance of this class.
     ''' </summary>
     ''' <returns>This class's Singleton instance.</returns>
-    Public Shared ReadOnly Property Instance As CabineTrk128Factory
+    Public Shared ReadOnly Property Instance As CabinetTrk128Factory
         Get
             Return mInstance
         End Get
