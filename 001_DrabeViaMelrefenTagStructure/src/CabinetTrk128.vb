@@ -406,13 +406,13 @@ Partial Public Class CabinetTrk128
 	''' </summary>
 	''' <param name="Data">The CabinetTrk-128 EPC data to be checked.</param>
 	''' <returns>A CabinetTrk128 object representing the EPC, or nothing if a conversion is not possible.</returns>
-	Public Shared Function TryConvertTagDataToAlderex96(ByVal Data As UInt16()) As CabinetTrk128
+	Public Shared Function TryConvertTagDataToAlderex128(ByVal Data As UInt16()) As CabinetTrk128
 		If Data Is Nothing Then Return Nothing
 		If Data.Length <> 9 Then Return Nothing
 		' Word 0 is the protocol control; the remaining eight words are the 128-bit EPC.
 		Dim Gen2PC As UInt16 = Data(0)
 		Dim EPCData As UInt16() = ArrayEx.GetSubset(Of UInt16)(Data, 1, 8)
-		Return TryConvertTagDataToCabinetTrk96(Gen2PC, EPCData)
+		Return TryConvertTagDataToCabinetTrk128(Gen2PC, EPCData)
 	End Function
 
 	''' <summary>
@@ -425,7 +425,7 @@ Partial Public Class CabinetTrk128
 	''' <param name="Gen2PC">Generation 2 Protocol Control (Gen2PC) word.</param>
 	''' <param name="EPCData">The CabinetTrk-128 EPC data to be checked.</param>
 	''' <returns>A CabinetTrk128 object representing the EPC, or nothing if a conversion is not possible.</returns>
-	Public Shared Function TryConvertTagDataToCabinetTrk96(ByVal Gen2PC As UInt16, ByVal EPCData As UInt16()) As CabinetTrk128
+	Public Shared Function TryConvertTagDataToCabinetTrk128(ByVal Gen2PC As UInt16, ByVal EPCData As UInt16()) As CabinetTrk128
 		If EPCData Is Nothing Then Return Nothing
 		' Eight 16-bit words make up the 128 bits given by NumBits.
 		If EPCData.Length <> 8 Then Return Nothing
@@ -442,7 +442,7 @@ Partial Public Class CabinetTrk128
 	''' </summary>
 	''' <param name="HexString">The CabinetTrk-128 string to be checked.</param>
 	''' <returns>A CabinetTrk128 object representing the EPC, or nothing if a conversion is not possible.</returns>
-	Public Shared Function TryConvertTagHexToCabinetTrk96(ByVal HexString As String) As CabinetTrk128
+	Public Shared Function TryConvertTagHexToCabinetTrk128(ByVal HexString As String) As CabinetTrk128
 		If String.IsNullOrEmpty(HexString) Then Return Nothing
 		Dim EPC As TDS.EPCEncoding = Nothing
 		Dim AlderexTag As CabinetTrk128 = Nothing
@@ -472,7 +472,7 @@ Partial Public Class CabinetTrk128
 	''' </summary>
 	''' <param name="RawURI">The CabinetTrk-128 URI to be checked.</param>
 	''' <returns>A CabinetTrk128 object representing the EPC, or nothing if a conversion is not possible.</returns>
-	Public Shared Function TryConvertRawURItoCabinetTrk96(ByVal RawURI As String) As CabinetTrk128
+	Public Shared Function TryConvertRawURItoCabinetTrk128(ByVal RawURI As String) As CabinetTrk128
 		If String.IsNullOrEmpty(RawURI) Then Return Nothing
 		' TryCast yields Nothing when the raw URI decodes to some other encoding type.
 		Return TryCast(TryConvertRawURIToEPCEncoding(RawURI), CabinetTrk128)

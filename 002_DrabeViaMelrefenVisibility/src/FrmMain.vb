@@ -774,7 +774,7 @@ Public Class FrmMain
                     lineFailure = 1
                     If status = TagManager.TagStatus.New Then
                         'Convert Tag to EPCBase
-                        epcBase = CabinetTrk128.TryConvertTagHexToCabinetTrk96(tag.EPCTag.GetHexStringFull)
+                        epcBase = CabinetTrk128.TryConvertTagHexToCabinetTrk128(tag.EPCTag.GetHexStringFull)
                         If epcBase Is Nothing Then Continue For
 
                         lineFailure = 2

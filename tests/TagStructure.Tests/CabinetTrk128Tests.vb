@@ -23,8 +23,8 @@ Public Class CabinetTrk128Tests
     <Fact>
     Public Sub DecodesReadFromPcWordsAndHex()
         Assert.IsType(Of CabinetTrk128)(EPCEncodingFactory.Create(Pc, Words))
-        AssertFields(CabinetTrk128.TryConvertTagDataToCabinetTrk96(Pc, Words))
-        AssertFields(CabinetTrk128.TryConvertTagHexToCabinetTrk96("4109000020062D0041420123456789ABCDEF"))
+        AssertFields(CabinetTrk128.TryConvertTagDataToCabinetTrk128(Pc, Words))
+        AssertFields(CabinetTrk128.TryConvertTagHexToCabinetTrk128("4109000020062D0041420123456789ABCDEF"))
     End Sub
 
     <Fact>
@@ -45,18 +45,18 @@ Public Class CabinetTrk128Tests
     Public Sub NonZeroReservedFieldIsRefused()
         Dim data = CType(Words.Clone(), UShort())
         data(0) = &H8000US
-        Dim tag = CabinetTrk128.TryConvertTagDataToCabinetTrk96(Pc, data)
+        Dim tag = CabinetTrk128.TryConvertTagDataToCabinetTrk128(Pc, data)
         Assert.Throws(Of EPCFieldOutOfRangeException)(Function() tag.Reserved_1)
         Assert.Throws(Of EPCFieldOutOfRangeException)(Sub() tag.Reserved_1 = 1)
     End Sub
 
     <Fact>
     Public Sub UnknownAfiIsRefused()
-        Assert.Null(CabinetTrk128.TryConvertTagDataToCabinetTrk96(&H410BUS, Words))
-        Assert.Null(CabinetTrk128.TryConvertTagHexToCabinetTrk96("410B000020062D0041420123456789ABCDEF"))
+        Assert.Null(CabinetTrk128.TryConvertTagDataToCabinetTrk128(&H410BUS, Words))
+        Assert.Null(CabinetTrk128.TryConvertTagHexToCabinetTrk128("410B000020062D0041420123456789ABCDEF"))
         Assert.False(CabinetTrk128.IsValidGen2PC(&H410BUS))
         ' A foreign tag (SGTIN-96) as the reader reports it, with its own PC word.
-        Assert.Null(CabinetTrk128.TryConvertTagHexToCabinetTrk96("30003034257BF7194E4000001A85"))
+        Assert.Null(CabinetTrk128.TryConvertTagHexToCabinetTrk128("30003034257BF7194E4000001A85"))
     End Sub
 
     <Fact>
