@@ -303,7 +303,7 @@ Partial Public Class CabinetTrk128
 			Dim serialNbrStr As String = Me.SerialNbr.ToString
 			' TagType.ToString yields the enum member name, such as "Door", or the bare number
 			' when the stored value matches no member.
-			Return String.Format(Namespace_Tag, tag_type_id, yearStr, doyStr, serialNbrStr)
+			Return String.Format(Tag_UniqueDataStr, tag_type_id, yearStr, doyStr, serialNbrStr)
 		End Get
 	End Property
 
@@ -670,8 +670,8 @@ Partial Public Class CabinetTrk128
 		End Try
 		' An empty result, including the all-zero case, skips the format check and is returned as
 		' is.
-		If (Not String.IsNullOrEmpty(ret)) AndAlso (Not Regex.IsMatch(ret, RegexValidation2Bytes)) Then
-			Throw New TDS.EPCFieldInvalidException(EncodingScheme, NameOf(EncodedJobPrefix), EncodedJobPrefix, Err_Str_JPInvalidFormat)
+		If (Not String.IsNullOrEmpty(ret)) AndAlso (Not Regex.IsMatch(ret, RegexValidationSNPrefix)) Then
+			Throw New TDS.EPCFieldInvalidException(EncodingScheme, NameOf(EncodedJobPrefix), EncodedJobPrefix, Err_Str_SNPInvalidFormat)
 		End If
 		Return ret
 	End Function
@@ -680,7 +680,7 @@ Partial Public Class CabinetTrk128
 		If SerialNbrPrefix.Length > 4 Then
 			Throw New TDS.EPCFieldOutOfRangeException(EncodingScheme, NameOf(SerialNbrPrefix), SerialNbrPrefix, 0, MaxSerialNbrPrefixLength)
 		End If
-		If (Not String.IsNullOrEmpty(SerialNbrPrefix)) AndAlso (Not Regex.IsMatch(SerialNbrPrefix, RegexValidation2Bytes)) Then
+		If (Not String.IsNullOrEmpty(SerialNbrPrefix)) AndAlso (Not Regex.IsMatch(SerialNbrPrefix, RegexValidationSNPrefix)) Then
 			Throw New TDS.EPCFieldInvalidException(EncodingScheme, NameOf(SerialNbrPrefix), Err_Str_SNPInvalidCharacter)
 		End If
 		' Letters A to Z encode as one byte each in UTF-8, so "AB" becomes {65, 66}.
@@ -691,7 +691,7 @@ Partial Public Class CabinetTrk128
 		Dim ret As Boolean = True
 		Try
 			' A null or empty prefix counts as valid.
-			If Not String.IsNullOrEmpty(SNPrefix) Then ret = Regex.IsMatch(SNPrefix, RegexValidation2Bytes)
+			If Not String.IsNullOrEmpty(SNPrefix) Then ret = Regex.IsMatch(SNPrefix, RegexValidationSNPrefix)
 		Catch ex As Exception
 			Logger.AppLogger.LogMsg(Logger.LogLevel.Error,
 									NameOf(AlderexTags) & "." & NameOf(IsSerialNbrPrefixValid) & " EXCEPTION",
