@@ -648,7 +648,7 @@ Partial Public Class CabinetTrk128
 
 	Protected Shared Function DecodeSerialNbrPrefix(ByVal EncodedJobPrefix As Byte()) As String
 		If EncodedJobPrefix Is Nothing Then Return String.Empty
-		If EncodedJobPrefix.Length > 4 Then
+		If EncodedJobPrefix.Length > MaxSerialNbrPrefixLength Then
 			Throw New TDS.EPCFieldOutOfRangeException(EncodingScheme, NameOf(EncodedJobPrefix), EncodedJobPrefix, MinSerialNbrPrefixValue, MaxSerialNbrPrefixValue)
 		End If
 		Dim ret As String = String.Empty
@@ -677,7 +677,7 @@ Partial Public Class CabinetTrk128
 	End Function
 
 	Protected Shared Function EncodeSerialNbrPrefix(ByVal SerialNbrPrefix As String) As Byte()
-		If SerialNbrPrefix.Length > 4 Then
+		If SerialNbrPrefix.Length > MaxSerialNbrPrefixLength Then
 			Throw New TDS.EPCFieldOutOfRangeException(EncodingScheme, NameOf(SerialNbrPrefix), SerialNbrPrefix, 0, MaxSerialNbrPrefixLength)
 		End If
 		If (Not String.IsNullOrEmpty(SerialNbrPrefix)) AndAlso (Not Regex.IsMatch(SerialNbrPrefix, RegexValidationSNPrefix)) Then
