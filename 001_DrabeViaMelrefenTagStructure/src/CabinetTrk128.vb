@@ -276,7 +276,7 @@ Partial Public Class CabinetTrk128
 	Public Property SerialNbrSuffix As UInt64
 		Get
 			' Bits 63 down to 0 span the full UInt64; only 0 falls below the minimum.
-			Return CType(GetEPCField(NameOf(SerialNbrSuffix), 63, 0, MinSerialNbrSfxValue, MaxSerialNbrSfxValue), UInt64)
+			Return GetEPCField(NameOf(SerialNbrSuffix), 63, 0, MinSerialNbrSfxValue, MaxSerialNbrSfxValue)
 		End Get
 		Set(value As UInt64)
 			SetEPCField(NameOf(SerialNbrSuffix), 63, 0, MinSerialNbrSfxValue, MaxSerialNbrSfxValue, value)
@@ -300,7 +300,7 @@ Partial Public Class CabinetTrk128
 			' numeric string representing the day of year
 			Dim doyStr As String = Me.DOY.ToString
 			' serial number: prefix and suffix
-			Dim serialNbrStr As String = Me.SerialNbr.ToString
+			Dim serialNbrStr As String = Me.SerialNbr
 			' TagType.ToString yields the enum member name, such as "Door", or the bare number
 			' when the stored value matches no member.
 			Return String.Format(Tag_UniqueDataStr, tag_type_id, yearStr, doyStr, serialNbrStr)

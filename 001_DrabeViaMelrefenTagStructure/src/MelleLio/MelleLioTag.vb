@@ -126,7 +126,7 @@ Public MustInherit Class MelleLioTag
     Protected Shared Function CreateEPCDataArray(ByVal NumWords As Integer, ByVal Header As Byte, ByVal SubHeader As Byte) As UShort()
         Dim NewEpcData(NumWords - 1) As UShort
         ' Header &HAB and SubHeader &HCD give &HABCD in the first word.
-        NewEpcData(0) = CType((CType(CUShort(Header) << 8, UShort) Or CType(SubHeader, UShort)), UShort)
+        NewEpcData(0) = (CUShort(Header) << 8) Or CUShort(SubHeader)
         Return NewEpcData
     End Function
 
