@@ -14,7 +14,7 @@ Public Class App
             Configuration.Initialize()
         Catch ex As System.Exception
             ' This cast only works while OnCreateDefaultProvider returns the file provider.
-            Dim fname = DirectCast(DirectCast(Configuration.Provider, Westwind.Utilities.Configuration.ConfigurationFileConfigurationProvider(Of AppConfig)), Westwind.Utilities.Configuration.ConfigurationFileConfigurationProvider(Of AppConfig)).ConfigurationFile
+            Dim fname = DirectCast(Configuration.Provider, Westwind.Utilities.Configuration.ConfigurationFileConfigurationProvider(Of AppConfig)).ConfigurationFile
             ' Spaces separate the time parts because a colon is not allowed in Windows file
             ' names.
             Dim name As String = Path.Combine(Path.GetDirectoryName(fname), String.Format("{0}_{1}.sxml", "DrabeViaConfiguration", Now.ToString("yyyy-MM-dd HH mm ss")))
