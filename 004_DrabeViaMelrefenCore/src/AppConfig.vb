@@ -86,7 +86,7 @@ Public Class AppConfig
         If Not System.IO.Directory.Exists(GetCommonAppFolder) Then System.IO.Directory.CreateDirectory(GetCommonAppFolder)
         ' The file is named after the section. For section "AppConfig" the path is the common
         ' application folder plus "AppConfig.xml".
-        Dim Provider As New ConfigurationFileConfigurationProvider(Of AppConfig)() With {
+        Return New ConfigurationFileConfigurationProvider(Of AppConfig)() With {
             .ConfigurationSection = sectionName,
             .ConfigurationFile = System.IO.Path.Combine(
                 GetCommonAppFolder,
@@ -95,7 +95,6 @@ Public Class AppConfig
             .EncryptionKey = KeyAppConfig,
             .PropertiesToEncrypt = FieldsToEncrypt
         }
-        Return Provider
 
     End Function
 #Region "SQLServerConfig"
