@@ -28,13 +28,11 @@ Module GlobalFunctions
     Friend Function GetLocalConnectionString() As String
         ' Called on the shared configuration before its values are read.
         App.Configuration.Provider.DecryptFields(App.Configuration)
-        Dim csb As New SqlConnectionStringBuilder
         GetLocalConnectionString = ConstructSqlConnection(App.Configuration.SQL_MELLELIO_DataSource, App.Configuration.SQL_MELLELIO_InitialCatalog, App.Configuration.SQL_MELLELIO_IntegratedSecurity, App.Configuration.SQL_MELLELIO_User, App.Configuration.SQL_MELLELIO_Password)
     End Function
 
     Friend Function GetCustomerConnectionString() As String
         App.Configuration.Provider.DecryptFields(App.Configuration)
-        Dim csb As New SqlConnectionStringBuilder
         GetCustomerConnectionString = ConstructSqlConnection(App.Configuration.SQLCustomerDataSource, App.Configuration.SQLCustomerInitialCatalog, App.Configuration.SQLCustomerIntegratedSecurity, App.Configuration.SQLCustomerUser, App.Configuration.SQLCustomerPassword)
 
     End Function
