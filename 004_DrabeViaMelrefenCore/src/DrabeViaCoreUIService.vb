@@ -55,8 +55,8 @@ Public Class DrabeViaCoreUIService
             Exit Sub
         End If
 
-        Dim deadcalbacks As List(Of ICoreUIServiceEvents)
-        deadcalbacks = New List(Of ICoreUIServiceEvents)
+        Dim deadCallbacks As List(Of ICoreUIServiceEvents)
+        deadCallbacks = New List(Of ICoreUIServiceEvents)
         SyncLock (Callbacks)
             For Each callback As ICoreUIServiceEvents In Callbacks
                 ' One log entry for each subscribed client, not one for each state change.
@@ -64,15 +64,15 @@ Public Class DrabeViaCoreUIService
                 Try
                     callback.ServiceStateChanged(status)
                 Catch tex As System.ServiceModel.CommunicationException
-                    deadcalbacks.Add(callback)
+                    deadCallbacks.Add(callback)
                     AppLogger.LogMsg(LogLevel.Info, "Unable to send data service state. Error: {0} {1}", tex.Message, tex.StackTrace)
                 Catch ex As Exception
-                    deadcalbacks.Add(callback)
+                    deadCallbacks.Add(callback)
                     AppLogger.LogMsg(LogLevel.CriticalError, "UI failed to receive data service state change. Unexpected error: {0}", ex.ToString)
                 End Try
             Next
         End SyncLock
-        RemoveDeadCallbacks(deadcalbacks)
+        RemoveDeadCallbacks(deadCallbacks)
 
     End Sub
     Public Function GetVersion() As String Implements ICoreUIService.GetVersion
