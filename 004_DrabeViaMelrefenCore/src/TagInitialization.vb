@@ -24,7 +24,7 @@ Public Class TagInitialization
     Private disposedValue As Boolean
     Private mStationType As String
     Private ReadOnly _tagInitTableDependency As SqlTableDependency(Of TagInit2020)
-    Private gSqlTableDependency As String
+    Private mChangeTypeLabel As String
     Sub New()
         _tagInitTableDependency = New SqlTableDependency(Of TagInit2020)(GetLocalConnectionString(), "TagInit2020")
         AddHandler _tagInitTableDependency.OnChanged, AddressOf mSqlTableDependency_RecordChanged
@@ -50,20 +50,20 @@ Public Class TagInitialization
             'switch on change types and do something appropriate 
             Select Case e.ChangeType
                 Case ChangeType.Insert
-                    gSqlTableDependency = "mSqlTableDependency_RecordChanged Insert"
+                    mChangeTypeLabel = "mSqlTableDependency_RecordChanged Insert"
                 Case ChangeType.Update
-                    gSqlTableDependency = "mSqlTableDependency_RecordChanged Update"
+                    mChangeTypeLabel = "mSqlTableDependency_RecordChanged Update"
                 Case ChangeType.Delete
-                    gSqlTableDependency = "mSqlTableDependency_RecordChanged Delete"
+                    mChangeTypeLabel = "mSqlTableDependency_RecordChanged Delete"
                 Case ChangeType.None
-                    gSqlTableDependency = "mSqlTableDependency_RecordChanged None"
+                    mChangeTypeLabel = "mSqlTableDependency_RecordChanged None"
                 ' Any other change type gets the same label as None.
                 Case Else
-                    gSqlTableDependency = "mSqlTableDependency_RecordChanged None"
+                    mChangeTypeLabel = "mSqlTableDependency_RecordChanged None"
             End Select
 
             ' Only inserts reach the manager. Updates and deletes just set the label.
-            If gSqlTableDependency = "mSqlTableDependency_RecordChanged Insert" Then
+            If mChangeTypeLabel = "mSqlTableDependency_RecordChanged Insert" Then
 
                 ' The manager gets a new TagInit2020 built from the entity's fields, with 0 as the
                 ' first argument, not the event's own entity.
