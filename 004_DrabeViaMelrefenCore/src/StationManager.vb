@@ -239,18 +239,18 @@ Public Class StationManager
           ' ------------------------------------------------------------------------------
           Dim found As Boolean = False
 
-          For Each STnMaster As StationMaster In LocalStationList
+          For Each StnMaster As StationMaster In LocalStationList
             ' Stations are matched by Name only, so a renamed station shows up as one RemoveInfo
             ' and one Added.
-            If STnMaster.Name = StnInfo.StnMaster.Name Then
+            If StnMaster.Name = StnInfo.StnMaster.Name Then
               ' The changed fields are copied onto the existing StnMaster, so subscribers keep the
               ' same StationInfo object.
-              If STnMaster <> StnInfo.StnMaster Then
-                StnInfo.StnMaster.IPAddress = STnMaster.IPAddress
-                StnInfo.StnMaster.Description = STnMaster.Description
-                StnInfo.StnMaster.AuthToken = STnMaster.AuthToken
-                StnInfo.StnMaster.AuthTimestamp = STnMaster.AuthTimestamp
-                StnInfo.StnMaster.LicenseKey = STnMaster.LicenseKey
+              If StnMaster <> StnInfo.StnMaster Then
+                StnInfo.StnMaster.IPAddress = StnMaster.IPAddress
+                StnInfo.StnMaster.Description = StnMaster.Description
+                StnInfo.StnMaster.AuthToken = StnMaster.AuthToken
+                StnInfo.StnMaster.AuthTimestamp = StnMaster.AuthTimestamp
+                StnInfo.StnMaster.LicenseKey = StnMaster.LicenseKey
 
                 'Notifies subscriber of STn Master Info is changes SvcMgr via SvcMgCoordinator for Client Service Event Management
                 RaiseEvent StationChanged(StationEventType.Modified, StnInfo)
