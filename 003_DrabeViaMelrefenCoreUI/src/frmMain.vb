@@ -28,9 +28,7 @@ Public Class frmMain
     Const COL_IPADDRS_STAT = 4 ' Station Status
     Const COL_UPTIME = 5 ' Station UpTime (since logged on)
     ''' <summary>
-    ''' The grid code below uses literal cell indexes 0 to 6 that match these constants, so changing
-    ''' a column's position means changing those literals as well. Column 7, Service Status, has no
-    ''' constant and is hidden.
+    ''' Column 7, Service Status, has no constant and is hidden.
     ''' </summary>
     Const COL_STNENABLED = 6 ' Station Enabled (in the APPDB it is enabled or not)
 
@@ -893,10 +891,10 @@ Public Class frmMain
             Me.SuspendLayout()
             'Name is a string and the rest for type changed
             myrow.Tag = stnMaster.Name
-            myrow.Cells(0).Value = stnMaster.Name
-            myrow.Cells(1).Value = stnMaster.Description
-            myrow.Cells(2).Value = stnMaster.StationType
-            myrow.Cells(3).Value = stnMaster.IPAddress
+            myrow.Cells(COL_STNNAME).Value = stnMaster.Name
+            myrow.Cells(COL_STNDESC).Value = stnMaster.Description
+            myrow.Cells(COL_STNTYPE).Value = stnMaster.StationType
+            myrow.Cells(COL_IPADDRS).Value = stnMaster.IPAddress
             Me.ResumeLayout()
             Logger.AppLogger.LogMsg(LogLevel.Debug, "updated station: {0} ({1})", stnMaster.Name, stnMaster.IPAddress)
         End If
@@ -911,17 +909,17 @@ Public Class frmMain
         'resume tells the program to resume drawing gui after all the updates.
         'apartment so only one update happens at a time
         Me.SuspendLayout()
-        myrow.Cells(3).Value = stnInfo.IPAddress
+        myrow.Cells(COL_IPADDRS).Value = stnInfo.IPAddress
 
         ' Uptime is computed from LoggedOn even for an offline station. tmrUpTime blanks it for
         ' offline stations within its next 3000 ms tick.
-        myrow.Cells(5).Value = FormatTimeElapsed(stnInfo.LoggedOn, Date.Now)
+        myrow.Cells(COL_UPTIME).Value = FormatTimeElapsed(stnInfo.LoggedOn, Date.Now)
         Logger.AppLogger.LogMsgUncond(LogLevel.Debug, "updated servicestatus for {0}: {1}", stnInfo.Name, stnInfo.StnStatus?.UpTime.TotalMinutes.ToString)
 
         If stnInfo.IsOnLine Then
-            NewInLineCell(myrow.Cells(4), "Connected", Color.Black, Color.LimeGreen)
+            NewInLineCell(myrow.Cells(COL_IPADDRS_STAT), "Connected", Color.Black, Color.LimeGreen)
         Else
-            NewInLineCell(myrow.Cells(4), "Disconnected", Color.White, Color.Red)
+            NewInLineCell(myrow.Cells(COL_IPADDRS_STAT), "Disconnected", Color.White, Color.Red)
         End If
 
         Me.ResumeLayout()
@@ -951,9 +949,9 @@ Public Class frmMain
         ' Column 6 is colEnabled, which is hidden in the designer. The text and colours written
         ' here appear only if that column is made visible.
         If stnStatus.IsRunning Then
-            NewInLineCell(myrow.Cells(6), "Enabled", Color.Black, Color.LimeGreen)
+            NewInLineCell(myrow.Cells(COL_STNENABLED), "Enabled", Color.Black, Color.LimeGreen)
         Else
-            NewInLineCell(myrow.Cells(6), "Service Stopped", Color.White, Color.Red)
+            NewInLineCell(myrow.Cells(COL_STNENABLED), "Service Stopped", Color.White, Color.Red)
         End If
 
         Logger.AppLogger.LogMsg(LogLevel.Debug, "updated upTime: {0}", stnStatus.UpTime.TotalMinutes.ToString)
@@ -969,7 +967,7 @@ Public Class frmMain
         'Apartment so no other processes work on the GUI
         Me.SuspendLayout()
         'Single Cell
-        StatusUpdate(myrow.Cells(5), upTimeText)
+        StatusUpdate(myrow.Cells(COL_UPTIME), upTimeText)
 
         Me.ResumeLayout()
     End Sub
@@ -986,9 +984,9 @@ Public Class frmMain
         End If
         Dim enabled = stnStatus.IsEnabled
         If stnStatus.IsRunning Then
-            NewInLineCell(myrow.Cells(6), "Enabled", Color.Black, Color.LimeGreen)
+            NewInLineCell(myrow.Cells(COL_STNENABLED), "Enabled", Color.Black, Color.LimeGreen)
         Else
-            NewInLineCell(myrow.Cells(6), "Service Stopped", Color.White, Color.Red)
+            NewInLineCell(myrow.Cells(COL_STNENABLED), "Service Stopped", Color.White, Color.Red)
         End If
 
         Logger.AppLogger.LogMsg(LogLevel.Debug, "updated upTime: {0}", stnStatus.UpTime.TotalMinutes.ToString)
@@ -1003,7 +1001,7 @@ Public Class frmMain
         'Apartment so no other processes work on the GUI
         Me.SuspendLayout()
         ' A Nothing value leaves the cell empty; light gray marks a station that is offline.
-        NewInLineCell(myrow.Cells(6), Nothing, Color.Black, Color.LightGray)
+        NewInLineCell(myrow.Cells(COL_STNENABLED), Nothing, Color.Black, Color.LightGray)
         Me.ResumeLayout()
     End Sub
 
@@ -1069,7 +1067,7 @@ Public Class frmMain
         For i = 0 To dgvStationStatus.Rows.Count - 1
             ' This compares trimmed text, unlike inGrid_GetRowByName, so " A" and "A" match here
             ' but not there.
-            If dgvStationStatus.Rows.Item(i).Cells(0).Value.ToString.Trim = stationName.Trim Then
+            If dgvStationStatus.Rows.Item(i).Cells(COL_STNNAME).Value.ToString.Trim = stationName.Trim Then
                 j = i
                 Exit For
             End If
@@ -1082,7 +1080,7 @@ Public Class frmMain
             ' Every row must have a value in column 0, because ToString is called on it. The match
             ' is exact with no trimming, and the first matching row wins, so a later duplicate row
             ' is never returned.
-            If row.Cells(0).Value.ToString = stationName Then
+            If row.Cells(COL_STNNAME).Value.ToString = stationName Then
                 Return row
             End If
         Next
