@@ -1061,7 +1061,7 @@ Public Class frmMain
     ' the station name. Then returns the row number associated
     ' with it if found. If not found return -1
     '=====================================================
-    Private Function inGrid_GetRowByIndex(stationName As String) As Integer
+    Private Function inGrid_GetRowIndexByName(stationName As String) As Integer
         Dim i As Integer
         Dim j As Integer = -1
         For i = 0 To dgvStationStatus.Rows.Count - 1
@@ -1282,7 +1282,7 @@ Public Class frmMain
     ' Periodically refreshes every station row from the
     ' station list held by the CORE service.
     '=====================================================
-    Private Sub tmrInterval_Tick(sender As Object, e As EventArgs) Handles _
+    Private Sub tmrStnStatRefsh_Tick(sender As Object, e As EventArgs) Handles _
 tmrStnStatRefsh.Tick
         ' Perform a periodic station status update
         ' by asking the CORE Service for the
