@@ -7,11 +7,11 @@ Imports Microsoft.VisualBasic.ApplicationServices
 Friend Class ControlApp
     Inherits WindowsFormsApplicationBase
 
-    Private Shared myCX As ControlApp
+    Private Shared myApp As ControlApp
 
     Public Shared Sub Main(ByVal args() As String)
-        myCX = New ControlApp
-        myCX.Run(args)
+        myApp = New ControlApp
+        myApp.Run(args)
     End Sub
 
     ''' <summary>
@@ -19,7 +19,7 @@ Friend Class ControlApp
     ''' </summary>
     Public Shared ReadOnly Property [Get] As ControlApp
         Get
-            Return myCX
+            Return myApp
         End Get
     End Property
 
@@ -39,11 +39,11 @@ Friend Class ControlApp
     ''' splash screen assigned this does nothing.
     ''' </summary>
     Public Shared Sub CloseSplashScreen()
-        If myCX.SplashScreen IsNot Nothing Then
-            If myCX.SplashScreen.InvokeRequired Then
-                myCX.SplashScreen.Invoke(New MethodInvoker(AddressOf CloseSplashScreen))
+        If myApp.SplashScreen IsNot Nothing Then
+            If myApp.SplashScreen.InvokeRequired Then
+                myApp.SplashScreen.Invoke(New MethodInvoker(AddressOf CloseSplashScreen))
             Else
-                myCX.SplashScreen.Close()
+                myApp.SplashScreen.Close()
             End If
         End If
     End Sub
