@@ -97,7 +97,7 @@ Partial Public Class MinToSysTrayMgr
         End Set
     End Property
 
-    Public Property BallonTipTitle() As String
+    Public Property BalloonTipTitle() As String
         Get
             Return NotifyIcon.BalloonTipTitle
         End Get
