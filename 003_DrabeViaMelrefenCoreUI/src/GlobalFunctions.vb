@@ -29,7 +29,6 @@ Friend Module GlobalFunctions
         ' Fields are decrypted before they are read, so the builder receives the plain user and
         ' password values.
         App.Configuration.Provider.DecryptFields(App.Configuration)
-        Dim myCX = New Data.SqlClient.SqlConnectionStringBuilder
         Return GetConnectionString(
             App.Configuration.SQL_MELLELIO_DataSource,
             App.Configuration.SQL_MELLELIO_InitialCatalog,
@@ -40,7 +39,6 @@ Friend Module GlobalFunctions
 
     Friend Function GetCustomerDBConnectionString() As String
         App.Configuration.Provider.DecryptFields(App.Configuration)
-        Dim myCX = New Data.SqlClient.SqlConnectionStringBuilder
         Return GetConnectionString(
             App.Configuration.CustomerDataSource,
             App.Configuration.CustomerInitialCatalog,

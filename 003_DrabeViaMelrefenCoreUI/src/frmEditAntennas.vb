@@ -97,7 +97,6 @@ Public Class frmEditAntennas
             Return False
         End If
         Dim objLVItem As ListViewItem = lvwAntennas.SelectedItems(0)
-        Dim strAntennaId As String = objLVItem.SubItems(0).Text
         Dim currentAntenna As AntennaMaster = CType(objLVItem.Tag, AntennaMaster)
         Dim wcfClient As New CoreUIClient(gWcfServiceContext, App.Configuration.CoreEndpointName)
         Dim blnAdded As Boolean = False
@@ -114,20 +113,18 @@ Public Class frmEditAntennas
 
             currentAntenna = antennaEditor.AntennaConfig
             antennaEditor.StationConfig = mSelectedStation
-            Dim antennaDetails As AntennaMaster = currentAntenna
             ' The row text changes only after the service accepts the update. On failure the row
             ' keeps its old values.
             If wcfClient.UpdateAntennaMaster(currentAntenna) Then
-                objLVItem.SubItems(0).Text = antennaDetails.AntennaID.ToString()
-                objLVItem.SubItems(1).Text = antennaDetails.RFIDAntenna.ToString()
-                objLVItem.SubItems(2).Text = antennaDetails.TxPower.ToString()
-                objLVItem.SubItems(3).Text = antennaDetails.RxSensitivity.ToString()
+                objLVItem.SubItems(0).Text = currentAntenna.AntennaID.ToString()
+                objLVItem.SubItems(1).Text = currentAntenna.RFIDAntenna.ToString()
+                objLVItem.SubItems(2).Text = currentAntenna.TxPower.ToString()
+                objLVItem.SubItems(3).Text = currentAntenna.RxSensitivity.ToString()
                 mblnChanged = True
                 ' Update menu options
                 UpdateMenuOptions()
                 blnAdded = True
             End If
-            antennaDetails = Nothing
         End Using
 
         Return blnAdded
@@ -144,7 +141,6 @@ Public Class frmEditAntennas
                 Return False
             End If
             Dim currentAntenna = antennaEditor.AntennaConfig
-            Dim nAntennas As Integer = lvwAntennas.Items.Count
             If wcfClient.InsertAntennaMaster(currentAntenna) Then
                 Dim strItems() As String = {currentAntenna.AntennaID.ToString(),
                                             currentAntenna.RFIDAntenna.ToString(),

@@ -246,9 +246,7 @@ Partial Public Class frmEditStations
 		' Subitem order must match the column order Name, Description, IP Address, because
 		' EditStation writes subitems 0 to 2 by position. Tag carries the StationMaster read by
 		' DeleteStation and SaveViewOrderConfiguration.
-		Dim lvi As New ListViewItem(New String() {stnConfig.Name, stnConfig.Description, stnConfig.IPAddress}) With {.Tag = stnConfig}
-
-		Return lvi
+		Return New ListViewItem(New String() {stnConfig.Name, stnConfig.Description, stnConfig.IPAddress}) With {.Tag = stnConfig}
 	End Function
 
 #Region "Add, Edit, Delete, Move Station functions"

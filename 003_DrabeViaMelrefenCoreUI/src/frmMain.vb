@@ -945,7 +945,6 @@ Public Class frmMain
             stnStatus = New StationStatus
         End If
 
-        Dim enabled = stnStatus.IsEnabled
         ' Column 6 is colEnabled, which is hidden in the designer. The text and colours written
         ' here appear only if that column is made visible.
         If stnStatus.IsRunning Then
@@ -982,7 +981,6 @@ Public Class frmMain
         If stnStatus Is Nothing Then
             stnStatus = New StationStatus
         End If
-        Dim enabled = stnStatus.IsEnabled
         If stnStatus.IsRunning Then
             NewInLineCell(myrow.Cells(COL_STNENABLED), "Enabled", Color.Black, Color.LimeGreen)
         Else
