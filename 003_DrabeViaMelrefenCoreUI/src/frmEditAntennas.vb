@@ -99,7 +99,7 @@ Public Class frmEditAntennas
         Dim objLVItem As ListViewItem = lvwAntennas.SelectedItems(0)
         Dim currentAntenna As AntennaMaster = CType(objLVItem.Tag, AntennaMaster)
         Dim wcfClient As New CoreUIClient(gWcfServiceContext, App.Configuration.CoreEndpointName)
-        Dim blnAdded As Boolean = False
+        Dim blnUpdated As Boolean = False
         If currentAntenna Is Nothing Then
             Return False
         End If
@@ -123,11 +123,11 @@ Public Class frmEditAntennas
                 mblnChanged = True
                 ' Update menu options
                 UpdateMenuOptions()
-                blnAdded = True
+                blnUpdated = True
             End If
         End Using
 
-        Return blnAdded
+        Return blnUpdated
     End Function
     Private Function InsertAntenna() As Boolean
         Dim blnAdded As Boolean = False
