@@ -6,7 +6,7 @@ Imports RenleTro.Windows.Forms
 Partial Public Class FrmOptions
     Inherits System.Windows.Forms.Form
 
-    Private _isInitialized As Boolean = False
+    Private _viewOnly As Boolean = False
 
     Private _keyboardButton As New OnScreenKeyboardButton
 
@@ -16,7 +16,7 @@ Partial Public Class FrmOptions
         ' This call is required by the designer.
         InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.
-        _isInitialized = ViewOnly
+        _viewOnly = ViewOnly
         _llrpControl = mRFIDCtrl
     End Sub
 
@@ -28,10 +28,10 @@ Partial Public Class FrmOptions
         ' Only the tab pages are disabled, so controls outside tbcPanels, such as the menu, OK and
         ' Cancel buttons, stay usable in view-only mode.
         For Each tp As Control In tbcPanels.TabPages
-            tp.Enabled = Not _isInitialized
+            tp.Enabled = Not _viewOnly
         Next
 
-        _networkTab = Nothing
+        _shownPage = Nothing
         ResetMenuButtons(btnGeneral)
 
         SelectPanelFromButton(btnGeneral)

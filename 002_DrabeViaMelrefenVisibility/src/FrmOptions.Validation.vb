@@ -64,9 +64,9 @@ Partial Public Class FrmOptions
    ''' </summary>
    Private Sub ShowPanel(page As TabPage, menuButton As Button)
 
-      If page IsNot Nothing AndAlso (Not page.Equals(Me._networkTab)) Then
+      If page IsNot Nothing AndAlso (Not page.Equals(Me._shownPage)) Then
          Me.tbcPanels.SelectedTab = page
-         Me._networkTab = page
+         Me._shownPage = page
          If menuButton Is Nothing Then
             menuButton = Me.FindButton(tlpMenu, Me.GetTabKey(page))
          End If

@@ -77,7 +77,7 @@ Partial Public Class FrmOptions
     ''' <summary>
     ''' This field is not WithEvents, so no Handles clause can bind to events of this page.
     ''' </summary>
-    Private _networkTab As TabPage
+    Private _shownPage As TabPage
 
 #Region "Class Level Declarations"
     ''' <summary>
