@@ -82,24 +82,24 @@ Partial Public Class FrmOptions
     ''' <summary>
     ''' Returns Nothing if the panel is Nothing or the matching control is not a Button.
     ''' </summary>
-    Private Function FindButton(any As TableLayoutPanel, tabPageName As String) As Button
-        If any Is Nothing Then Return Nothing
-        Return TryCast(FindControlByName(any, tabPageName), Button)
+    Private Function FindButton(panel As TableLayoutPanel, buttonName As String) As Button
+        If panel Is Nothing Then Return Nothing
+        Return TryCast(FindControlByName(panel, buttonName), Button)
     End Function
 
     ''' <summary>
     ''' Direct children are checked before descending, so a nearer match wins over a deeper one.
     ''' Returns Nothing when no control has the name.
     ''' </summary>
-    Private Function FindControlByName(any As Control, name As String) As Control
+    Private Function FindControlByName(parent As Control, name As String) As Control
 
-        For Each val As Control In any.Controls
-            If val.Name = name Then Return val
+        For Each child As Control In parent.Controls
+            If child.Name = name Then Return child
         Next
 
-        For Each val As Control In any.Controls
-            Dim cc = FindControlByName(val, name)
-            If cc IsNot Nothing Then Return cc
+        For Each child As Control In parent.Controls
+            Dim found = FindControlByName(child, name)
+            If found IsNot Nothing Then Return found
         Next
 
         Return Nothing
@@ -110,8 +110,8 @@ Partial Public Class FrmOptions
     ''' Replaces the first three characters with "btn", so "tabGeneral" gives "btnGeneral". A name
     ''' shorter than three characters throws.
     ''' </summary>
-    Private Function GetTabKey(TapPage As TabPage) As String
-        Return "btn" & TapPage.Name.Substring(3)
+    Private Function GetTabKey(page As TabPage) As String
+        Return "btn" & page.Name.Substring(3)
     End Function
 
     Private Sub ResetMenuButtons(tabButton As Button)
