@@ -10,7 +10,7 @@ Public Class FrmReport
     Private _RetrievedDataset As dsTagData
     Private _ThreadBusy1 As Boolean = False
     Private _ThreadBusy2 As Boolean = False
-    Private _ccc As CoreClientControl
+    Private _coreCtrl As CoreClientControl
     Private _source As String = "Visibility"
     Private _ControlAppClosing As Boolean = False
 
@@ -22,7 +22,7 @@ Public Class FrmReport
         ' Add any initialization after the InitializeComponent() call.
         cbFilter.SelectedItem = "None"
         cbType.SelectedItem = "POS TCN"
-        _ccc = CoreCtrl
+        _coreCtrl = CoreCtrl
 
         ' The grid is rebound to this dataset rather than the one the designer created.
         _RetrievedDataset = New dsTagData
@@ -43,7 +43,7 @@ Public Class FrmReport
             ' This runs on the UI thread. The flag is cleared after the catch, so an error never
             ' leaves searching blocked.
             If (Not _ThreadBusy2) Then
-                If (_ccc IsNot Nothing AndAlso _ccc.IsRunning) Then
+                If (_coreCtrl IsNot Nothing AndAlso _coreCtrl.IsRunning) Then
                     _ThreadBusy2 = True
                     ' The grid is cleared before the lookup, so a failed lookup or one with no
                     ' reads leaves it empty.
@@ -97,7 +97,7 @@ Public Class FrmReport
                     Dim inc As Integer = 1
 
                     ' A False return adds nothing and shows no message.
-                    If _ccc.GetObservationByEPC(EPC, Response) Then
+                    If _coreCtrl.GetObservationByEPC(EPC, Response) Then
                         For Each o In Response.ObservationList
                             ObservationList.Add(o)
                         Next
