@@ -144,7 +144,7 @@ Public Class FrmReport
                 End If
             End If
         Catch ex As Exception
-            AppLogger.LogMsg(CType(1, LogLevel), "[{Visibility}] Error during SN Submission", ex)
+            AppLogger.LogMsg(LogLevel.ErrorAlert, "[{Visibility}] Error during SN Submission", ex)
             BigMessageBox.Show(ex.Message, "Visibility Client", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
         End Try
 
