@@ -959,7 +959,7 @@ Public Class FrmMain
                 newAuth = False
             Else
                 ' Not IsError
-                newAuth = Not CType(e, CoreMessage).IsError
+                newAuth = Not e.IsError
             End If
 
             AppLogger.LogMsg(LogLevel.Trace, "Visibility.mCoreCtrl_AuthenticationChanged", e.ErrMsg.ToString)
@@ -971,7 +971,7 @@ Public Class FrmMain
                 e.ErrMsg &= "  Check DeviceType parameter in Visibility.config file."
             End If
 
-            mCoreCtrlIsConnected = Not CType(e, CoreMessage).IsError
+            mCoreCtrlIsConnected = Not e.IsError
 
 
             If mCoreCtrlIsConnected And mCoreCtrl.IsConnected("mCoreCtrl_AuthenticationChanged") Then
