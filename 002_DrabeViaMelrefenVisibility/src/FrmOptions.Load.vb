@@ -109,7 +109,6 @@ Partial Public Class FrmOptions
     Private Sub NavigationButtonClick(c As Object, e As System.EventArgs) Handles btnSecurity.Click, btnRFIDReader.Click, btnGeneral.Click
         ' TryCast gives Nothing if the sender is not a Button. Only the three menu buttons are
         ' wired to this handler.
-        Dim S As Button = TryCast(c, Button)
-        ResetMenuButtons(S)
+        ResetMenuButtons(TryCast(c, Button))
     End Sub
 End Class
