@@ -557,20 +557,19 @@ Partial Public Class LLRPControl
 	End Sub
 
 	Public Sub SetAntennaConfiguration(AntennaId As Int32, Enabled As Boolean, TxPower_dBm As Double, RxSensitivity_dBm As Int32)
-		Dim intAntennaID As Integer = CInt(AntennaId)
 		' The id is the Hashtable key and must also fit a UInt16 for AntId and RFIDAntenna. An
 		' existing entry keeps its Active flag.
 		If mAntennaConfig.Contains(AntennaId) Then
 			Dim ctl As AntennaControl = mAntennaConfig(AntennaId)
-			ctl.AntId = intAntennaID
-			ctl.RFIDAntenna = intAntennaID
+			ctl.AntId = AntennaId
+			ctl.RFIDAntenna = AntennaId
 			ctl.Enabled = Enabled
 			ctl.TxPower_dBm = TxPower_dBm
 			ctl.RxSensitivity_dBm = RxSensitivity_dBm
 		Else
 			Dim ctl As New AntennaControl
-			ctl.AntId = intAntennaID
-			ctl.RFIDAntenna = intAntennaID
+			ctl.AntId = AntennaId
+			ctl.RFIDAntenna = AntennaId
 			ctl.Enabled = Enabled
 			ctl.Active = False
 			ctl.TxPower_dBm = TxPower_dBm
@@ -1626,7 +1625,7 @@ Partial Public Class LLRPControl
 	Protected Function HandleDisableRead() As Boolean
 		' One-shot: a period of -1 makes the idle timer fire once, after mIdle_Interval_MS. It is
 		' armed even when the disable below fails.
-		mProcessIdleOutTimer.Change(CInt(mIdle_Interval_MS), -1)											  'on = provided , off = -1			
+		mProcessIdleOutTimer.Change(mIdle_Interval_MS, -1)											  'on = provided , off = -1			
 		' mROSpec must have been built by an earlier enable or config change. If it is Nothing
 		' this throws, and ThreadMain faults.
 		mLLRPComm.DisableROSpec(mROSpec.ROSpecID)
