@@ -21,7 +21,7 @@ Partial Public Class LLRPControl
 		mQuickScanTimer = New System.Threading.Timer(AddressOf OnQuickScanTime, Nothing, Timeout.Infinite, Timeout.Infinite)
 		mReadDisabledEvent = New AutoResetEvent(False)
 		mWakeupInterval = DEFAULT_WAKEUP_INTERVAL_MS
-		mQuickScan_Interval_MS = DEFAULT_QucikScanInterval
+		mQuickScan_Interval_MS = DEFAULT_QuickScanInterval
 		mMusterScan_Interval_MS = DEFAULT_MusterScanInterval
 		mIdle_Interval_MS = DEFAULT_IdleInterval
 	End Sub

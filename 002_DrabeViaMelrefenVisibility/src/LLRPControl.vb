@@ -26,7 +26,7 @@ Partial Public Class LLRPControl
 
 #Region "Members"
 
-	Protected Const DEFAULT_QucikScanInterval As Integer = 4000
+	Protected Const DEFAULT_QuickScanInterval As Integer = 4000
 	Protected Const DEFAULT_MusterScanInterval As Integer = 15000
 	Protected Const DEFAULT_IdleInterval As Integer = 6000
 	Protected Const MIN_WAKEUP_INTERVAL_MS As Integer = 250
