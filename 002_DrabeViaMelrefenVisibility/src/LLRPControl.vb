@@ -442,7 +442,7 @@ Partial Public Class LLRPControl
 		End Get
 	End Property
 
-	Public ReadOnly Property ModeName() As String
+	Public ReadOnly Property ModelName() As String
 		Get
 			Select Case mModelNameCode
 				Case 0 : Return "Unknown"

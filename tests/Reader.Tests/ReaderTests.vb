@@ -76,7 +76,7 @@ Public Class ReaderTests
 		Connect()
 		Assert.True(mCtl.IsConnected)
 		Assert.Equal("Impinj", mCtl.MfrName)
-		Assert.Equal("xPortal", mCtl.ModeName)
+		Assert.Equal("xPortal", mCtl.ModelName)
 		Assert.Equal("5.12.0.240", mCtl.FirmwareVersion)
 		Assert.Equal(4, mCtl.NumAntennas)
 		Assert.Equal("EPC 96 00000000000000000000BEEF", mCtl.Id)
