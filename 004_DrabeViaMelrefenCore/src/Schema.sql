@@ -1,4 +1,4 @@
--- Tables of the core service's database (columns as in the data contracts of part 005).
+-- Tables of the core service's database (columns as in the data contracts of RenleTroMelrefenCore).
 CREATE TABLE StationMaster (
     RecId INT IDENTITY(1,1) PRIMARY KEY,
     Name NVARCHAR(50) NOT NULL,
